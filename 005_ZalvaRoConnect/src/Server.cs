@@ -4,7 +4,7 @@ using System;
 using System.Collections.Generic;
 using System.Diagnostics;
 using ZalvaRo.Net;
-using ZalvaRo.Objects.StockData;
+using static ZalvaRo.Objects.StockData;
 using ZalvaRo.System32;
 
 namespace ZalvaRo.Connect

@@ -1,0 +1,20 @@
+#!/usr/bin/env bash
+# Builds every part of MilaTro (MilaTro.slnx) and runs the tests under Mono, then prints
+# "N passed, N failed". Needs the .NET SDK, and mono-devel, xvfb and xauth from Debian.
+set -u
+cd "$(dirname "$0")"
+dotnet build MilaTro.slnx -nologo -v:q || exit 1
+packages=$(dotnet nuget locals global-packages --list | sed 's/^[^:]*: *//')
+runner="$packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
+out=$(mktemp)
+(cd tests/MilaTro.Tests/bin/Debug/net48 &&
+  MONO_IOMAP=all xvfb-run -a mono "$runner" MilaTro.Tests.dll -noshadow -verbose "$@") 2>&1 | tee "$out"
+line=$(grep -E 'Total: [0-9]+' "$out" | tail -n 1)
+rm -f "$out"
+total=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/')
+failed=$(echo "$line" | sed -E 's/.*Failed: ([0-9]+).*/\1/')
+errors=$(echo "$line" | sed -E 's/.*Errors: ([0-9]+).*/\1/')
+skipped=$(echo "$line" | sed -E 's/.*Skipped: ([0-9]+).*/\1/')
+[ -n "$line" ] || { echo "0 passed, 1 failed"; exit 1; }
+echo "$((total - failed - errors - skipped)) passed, $((failed + errors)) failed"
+[ "$((failed + errors))" -eq 0 ] && [ "$total" -gt 0 ]
