@@ -132,6 +132,8 @@ namespace ZalvaRo.Net
                         oResult.Append(sTemp);
                     }
                 } while (nCount > 0);
+                // Closing the response hands the connection back; unclosed ones block later requests.
+                oResponse.Close();
 
                 oData = oResult.ToString();
             }

@@ -111,7 +111,7 @@ Public Class Main
         If (Not String.IsNullOrEmpty(Me.txtSymbol.Text)) Then
             If (Not Me.oApp.IsOffline) AndAlso (Me.oApp.IsAuthorized) Then
                 Me.oApp.Server.DataRequest = New Server.ServerDataRequest
-                Me.oApp.Server.DataRequest.Type = Server.ServerDataType.GetStockInfo
+                Me.oApp.Server.DataRequest.Type = Server.ServerDataType.Profile
                 Me.oApp.Server.DataRequest.Symbol = Me.txtSymbol.Text.Trim
 
                 Me.InitializeServer()
@@ -141,7 +141,7 @@ Public Class Main
         If (Not IsNothing(Me.cbbIndexes.SelectedItem)) AndAlso (Not IsNothing(CType(Me.cbbIndexes.SelectedItem, ListItem).Value)) AndAlso (IsNumeric(CType(Me.cbbIndexes.SelectedItem, ListItem).Value)) Then
             If (Not Me.oApp.IsOffline) AndAlso (Me.oApp.IsAuthorized) Then
                 Me.oApp.Server.DataRequest = New Server.ServerDataRequest
-                Me.oApp.Server.DataRequest.Type = Server.ServerDataType.GetMarketInfo
+                Me.oApp.Server.DataRequest.Type = Server.ServerDataType.Index
                 Me.oApp.Server.DataRequest.ID = CInt(CType(Me.cbbIndexes.SelectedItem, ListItem).Value)
 
                 ' InitializeServer detaches every Complete handler, so it must run before the
@@ -172,7 +172,7 @@ Public Class Main
     Public Sub LoadMarket(Optional ByVal bShowStatus As Boolean = False)
         If (Not Me.oApp.IsOffline) AndAlso (Me.oApp.IsAuthorized) Then
             Me.oApp.Server.DataRequest = New Server.ServerDataRequest
-            Me.oApp.Server.DataRequest.Type = Server.ServerDataType.GetMarketData
+            Me.oApp.Server.DataRequest.Type = Server.ServerDataType.Market
 
             Me.InitializeServer()
 
@@ -197,7 +197,7 @@ Public Class Main
         If (Not IsNothing(oReport)) Then
             If (Not Me.oApp.IsOffline) AndAlso (Me.oApp.IsAuthorized) Then
                 Me.oApp.Server.DataRequest = New Server.ServerDataRequest
-                Me.oApp.Server.DataRequest.Type = Server.ServerDataType.GetReportData
+                Me.oApp.Server.DataRequest.Type = Server.ServerDataType.Report
                 Me.oApp.Server.DataRequest.Name = oReport.Name
                 ' The market ID comes from the index combo on the Market tab.
                 Me.oApp.Server.DataRequest.MarketID = CInt(CType(Me.cbbIndexes.SelectedItem, ListItem).Value)
@@ -233,7 +233,7 @@ Public Class Main
     Public Sub Search(Optional ByVal oInvestmentType As Server.ServerDataInvestmentType = Server.ServerDataInvestmentType.Stock, Optional ByVal oStrength As Server.ServerDataStrengthType = Server.ServerDataStrengthType.None, Optional ByVal oGrowth As Server.ServerDataGrowthType = Server.ServerDataGrowthType.None, Optional ByVal oValue As Server.ServerDataValueType = Server.ServerDataValueType.None, Optional ByVal oRisk As Server.ServerDataRiskType = Server.ServerDataRiskType.None, Optional ByVal oIndustry As Server.ServerDataStrengthType = Server.ServerDataStrengthType.None, Optional ByVal oTrend As Server.ServerDataTrendType = Server.ServerDataTrendType.None, Optional ByVal oCapitalization As Server.ServerDataCapitalizationType = Server.ServerDataCapitalizationType.None, Optional ByVal nPriceMin As Double = 0, Optional ByVal nPriceMax As Double = 0, Optional ByVal nMarketID As Int32 = 1, Optional ByVal nInvestmentValue As Double = 10000, Optional ByVal bShowStatus As Boolean = True)
         If (Not Me.oApp.IsOffline) AndAlso (Me.oApp.IsAuthorized) Then
             Me.oApp.Server.DataRequest = New Server.ServerDataRequest
-            Me.oApp.Server.DataRequest.Type = Server.ServerDataType.GetRecommendations
+            Me.oApp.Server.DataRequest.Type = Server.ServerDataType.Search
             Me.oApp.Server.DataRequest.InvestmentType = oInvestmentType
             Me.oApp.Server.DataRequest.Strength = oStrength
             Me.oApp.Server.DataRequest.Growth = oGrowth

@@ -76,7 +76,7 @@ Public Class SearchDialog
             If cbbInvestmentType.SelectedIndex >= 0 AndAlso Not IsNothing(CType(cbbInvestmentType.SelectedItem, ListItem).Value) Then
                 Return CType(CType(cbbInvestmentType.SelectedItem, ListItem).Value, ServerDataInvestmentType)
             Else
-                Return ServerDataInvestmentType.Any
+                Return ServerDataInvestmentType.None
             End If
         End Get
     End Property
@@ -86,7 +86,7 @@ Public Class SearchDialog
             If cbbStrength.SelectedIndex >= 0 AndAlso Not IsNothing(CType(cbbStrength.SelectedItem, ListItem).Value) Then
                 Return CType(CType(cbbStrength.SelectedItem, ListItem).Value, ServerDataStrengthType)
             Else
-                Return ServerDataStrengthType.Any
+                Return ServerDataStrengthType.None
             End If
         End Get
     End Property
@@ -96,7 +96,7 @@ Public Class SearchDialog
             If cbbGrowth.SelectedIndex >= 0 AndAlso Not IsNothing(CType(cbbGrowth.SelectedItem, ListItem).Value) Then
                 Return CType(CType(cbbGrowth.SelectedItem, ListItem).Value, ServerDataGrowthType)
             Else
-                Return ServerDataGrowthType.Any
+                Return ServerDataGrowthType.None
             End If
         End Get
     End Property
@@ -106,7 +106,7 @@ Public Class SearchDialog
             If cbbValue.SelectedIndex >= 0 AndAlso Not IsNothing(CType(cbbValue.SelectedItem, ListItem).Value) Then
                 Return CType(CType(cbbValue.SelectedItem, ListItem).Value, ServerDataValueType)
             Else
-                Return ServerDataValueType.Any
+                Return ServerDataValueType.None
             End If
         End Get
     End Property
@@ -116,7 +116,7 @@ Public Class SearchDialog
             If cbbRisk.SelectedIndex >= 0 AndAlso Not IsNothing(CType(cbbRisk.SelectedItem, ListItem).Value) Then
                 Return CType(CType(cbbRisk.SelectedItem, ListItem).Value, ServerDataRiskType)
             Else
-                Return ServerDataRiskType.Any
+                Return ServerDataRiskType.None
             End If
         End Get
     End Property
@@ -126,7 +126,7 @@ Public Class SearchDialog
             If cbbIndustry.SelectedIndex >= 0 AndAlso Not IsNothing(CType(cbbIndustry.SelectedItem, ListItem).Value) Then
                 Return CType(CType(cbbIndustry.SelectedItem, ListItem).Value, ServerDataStrengthType)
             Else
-                Return ServerDataStrengthType.Any
+                Return ServerDataStrengthType.None
             End If
         End Get
     End Property
@@ -136,7 +136,7 @@ Public Class SearchDialog
             If cbbTrend.SelectedIndex >= 0 AndAlso Not IsNothing(CType(cbbTrend.SelectedItem, ListItem).Value) Then
                 Return CType(CType(cbbTrend.SelectedItem, ListItem).Value, ServerDataTrendType)
             Else
-                Return ServerDataTrendType.Any
+                Return ServerDataTrendType.None
             End If
         End Get
     End Property
@@ -170,7 +170,7 @@ Public Class SearchDialog
             If cbbCapitalization.SelectedIndex >= 0 AndAlso Not IsNothing(CType(cbbCapitalization.SelectedItem, ListItem).Value) Then
                 Return CType(CType(cbbCapitalization.SelectedItem, ListItem).Value, ServerDataCapitalizationType)
             Else
-                Return ServerDataCapitalizationType.Any
+                Return ServerDataCapitalizationType.None
             End If
         End Get
     End Property
@@ -262,7 +262,7 @@ Public Class SearchDialog
             For Each row As DataRow In m_dtInvestmentTypes.Rows
                 ' Type and market lists come straight from the caller's tables and need "Name" and
                 ' "ID" columns. No "Any" entry is added here, so an unselected type falls back to
-                ' ServerDataInvestmentType.Any in the property.
+                ' ServerDataInvestmentType.None in the property.
                 cbbInvestmentType.Items.Add(New ListItem(row("Name"), row("ID")))
             Next
 

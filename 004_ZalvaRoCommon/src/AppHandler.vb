@@ -584,7 +584,7 @@ Public Class AppHandler
             DoStartup = DoRegister()
         ElseIf oResults = Windows.Forms.DialogResult.OK Then
             Connect.Server.Redirect( _
-                Connect.Server.ServerRedirectionType.Trial, _
+                Connect.Server.ServerRedirectionType.Order, _
                 oAppConfig.ID, _
                 oAppConfig.AccessKey _
             )
@@ -934,7 +934,7 @@ Public Class AppHandler
     End Sub
 
     Private Sub OnHelpProduct()
-        oServer.Redirect(Server.ServerRedirectionType.Product)
+        oServer.Redirect(Server.ServerRedirectionType.ProductInfo)
     End Sub
 
     Private Sub OnHelpSupport()
@@ -946,7 +946,7 @@ Public Class AppHandler
     End Sub
 
     Private Sub OnHelpAccount()
-        oServer.Redirect(Server.ServerRedirectionType.Account)
+        oServer.Redirect(Server.ServerRedirectionType.Manage)
     End Sub
 
     Private Sub OnHelpAbout()

@@ -46,6 +46,6 @@ Public Class TrialDlg
 
     Private Sub btnOrder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOrder.Click
         ' No DialogResult is set here, so the dialog stays open after this call.
-        Connect.Server.Redirect(Connect.Server.ServerRedirectionType.OrderURL, m_oAppConfig.ID, m_oAppConfig.AccessKey)
+        Connect.Server.Redirect(Connect.Server.ServerRedirectionType.Order, m_oAppConfig.ID, m_oAppConfig.AccessKey)
     End Sub
 End Class

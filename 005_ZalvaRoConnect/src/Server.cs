@@ -74,6 +74,7 @@ namespace ZalvaRo.Connect
             Currency = 5,
             Future = 6,
             Option = 7,
+            Index = 8,
         }
 
         public enum ServerDataPickType
@@ -219,8 +220,8 @@ namespace ZalvaRo.Connect
         public Server()
         {
             // initialize members
-            this.m_sServiceURL = "http://service.example";
-            this.m_sServerURL = "http://server.example";
+            this.m_sServiceURL = System.Configuration.ConfigurationManager.AppSettings["ServiceURL"] ?? "http://service.example";
+            this.m_sServerURL = System.Configuration.ConfigurationManager.AppSettings["ServerURL"] ?? "http://server.example";
             this.m_sApplicationID = string.Empty;
             this.m_sAccessKey = string.Empty;
 

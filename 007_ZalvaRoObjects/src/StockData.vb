@@ -23,6 +23,7 @@ Public Class StockData
         Currency
         Future
         [Option]
+        Index
     End Enum
 
     Public Enum PickType

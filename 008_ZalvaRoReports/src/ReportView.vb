@@ -49,7 +49,7 @@ Public Class ReportView
             ' Quote and Profile are shown for all four types; only the rows inside them vary by
             ' type.
             If m_oData.Type = StockData.InvestmentType.Stock OrElse _
-                    m_oData.Type = StockData.InvestmentType.Fund OrElse _
+                    m_oData.Type = StockData.InvestmentType.MutualFund OrElse _
                     m_oData.Type = StockData.InvestmentType.ETF OrElse _
                     m_oData.Type = StockData.InvestmentType.Bond Then
                 Quote.Company = m_oData.Name
@@ -67,7 +67,7 @@ Public Class ReportView
                 ' Bonds take the branch below instead, which shows Price rather than Last Price
                 ' and has no trading range or volume rows.
                 If m_oData.Type = StockData.InvestmentType.Stock OrElse _
-                        m_oData.Type = StockData.InvestmentType.Fund OrElse _
+                        m_oData.Type = StockData.InvestmentType.MutualFund OrElse _
                         m_oData.Type = StockData.InvestmentType.ETF Then
                     Quote.ListCtrl.AddItem("Last Trade", Formatter.FormatDate(m_oData.LastTrade, "ddd, MMM dd, yyyy h:mm tt"))
                     Quote.ListCtrl.AddItem("Last Price", Formatter.FormatNumber(m_oData.Price, 2, False, 0.0#))
@@ -121,7 +121,7 @@ Public Class ReportView
                 TabCtrl.TabPages.Add(tpQuote)
             End If
             If m_oData.Type = StockData.InvestmentType.Stock OrElse _
-                    m_oData.Type = StockData.InvestmentType.Fund OrElse _
+                    m_oData.Type = StockData.InvestmentType.MutualFund OrElse _
                     m_oData.Type = StockData.InvestmentType.ETF OrElse _
                     m_oData.Type = StockData.InvestmentType.Bond Then
                 Profile.Company = m_oData.Name
@@ -147,7 +147,7 @@ Public Class ReportView
                     Profile.ListCtrl.AddItem("Shares Short (Last Month)", Formatter.GetRatioStr(m_oData.ShortShares1M, m_oData.SharesOutstanding, 0, False, 0.0#))
                     Profile.ListCtrl.AddItem("Shares Short (Change)", Formatter.GetGrowthStr(m_oData.ShortShares, m_oData.ShortShares1M, False, 0.0#), ColorTranslatorEx.FromNumericValue(Calculator.GetGrowth(m_oData.ShortShares, m_oData.ShortShares1M, 1.0#), False))
 
-                ElseIf m_oData.Type = StockData.InvestmentType.Fund OrElse _
+                ElseIf m_oData.Type = StockData.InvestmentType.MutualFund OrElse _
                         m_oData.Type = StockData.InvestmentType.ETF Then
                     Profile.ListCtrl.AddItem("Category", Formatter.FormatString(m_oData.FundCategory))
                     Profile.ListCtrl.AddItem("Family", Formatter.FormatString(m_oData.FundFamily))
@@ -160,7 +160,7 @@ Public Class ReportView
             End If
             ' Bonds get no Statistics tab, so the Else branches inside cover funds and ETFs only.
             If m_oData.Type = StockData.InvestmentType.Stock OrElse _
-                    m_oData.Type = StockData.InvestmentType.Fund OrElse _
+                    m_oData.Type = StockData.InvestmentType.MutualFund OrElse _
                     m_oData.Type = StockData.InvestmentType.ETF Then
                 Statistics.Company = m_oData.Name
                 Statistics.Symbol = m_oData.Symbol
@@ -320,7 +320,7 @@ Public Class ReportView
             End If
             ' Projection is left out for bonds.
             If m_oData.Type = StockData.InvestmentType.Stock OrElse _
-                    m_oData.Type = StockData.InvestmentType.Fund OrElse _
+                    m_oData.Type = StockData.InvestmentType.MutualFund OrElse _
                     m_oData.Type = StockData.InvestmentType.ETF Then
                 Projection.Company = m_oData.Name
                 Projection.Symbol = m_oData.Symbol
