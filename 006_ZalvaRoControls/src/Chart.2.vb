@@ -4,7 +4,7 @@ Imports ZalvaRo.Controls.Chart.Indicator
 Imports Microsoft.VisualBasic.CompilerServices
 
 Partial Public Class Chart
-    Inherits UserControl
+    Inherits System.Windows.Forms.UserControl
 
     '+
 '================================================================================================================
@@ -649,7 +649,7 @@ Dim eType As Indicator.IndicatorType
         oInd.Ratio = oIndicatorsDlg.GetChartWidth(nChart)
         oInd.ShowXAxisLabels = False
         
-        For nIndex = 0 To oIndicatorsDlg.Item(nChart) - 1 Step 1
+        For nIndex = 0 To oIndicatorsDlg.IndicatorCount(nChart) - 1 Step 1
 
             eType = CType(oIndicatorsDlg.GetItemValue(nChart, nIndex, "Indicator"), Indicator.IndicatorType)
             oIndicator.Type = eType

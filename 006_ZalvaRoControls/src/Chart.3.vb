@@ -342,7 +342,9 @@ Partial Public Class Chart
 		Private m_nSelectionPos As Double = Double.NaN
 		Private m_iSelectionImage As PictureBox = Nothing
 		Private m_oParent As Control = Nothing
+#If False Then
 		Private m_oLegend As LegendView = Nothing
+#End If
 #End Region
 
 #Region "ChartView Properties"

@@ -508,6 +508,8 @@ Partial Public Class Chart
 
 #Region " Chart.LegendView (Class) "
 
+    ' Used only by the legend drawn on a child control (Chart.4.vb), which stays out of the build.
+#If False Then
     ''' <summary>
     ''' A control with a transparent background that shows one image over whatever lies beneath
     ''' it.
@@ -565,6 +567,7 @@ Partial Public Class Chart
         End Sub
 
     End Class
+#End If
 
 #End Region
 

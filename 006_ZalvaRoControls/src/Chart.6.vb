@@ -87,18 +87,18 @@ Partial Public Class Chart
                         oDataInfo.YValue2 = 0
                     Case IndicatorType.MovingAverage
                         If m_oParameters.Count = 1 Then
-                            oDataInfo.YValue = oStockData.GetMovingAverage(nIndex, GetParameterValue(m_oParameters.ParameterList(0).Value))
+                            oDataInfo.YValue = oStockData.GetMovingAverage(nIndex, GetParameterValue(m_oParameters.Parameter(0).Value))
                             If m_oLineType <> LineType.Line Then oDataInfo.YValue2 = 0
                         End If
                     Case IndicatorType.AvgVolume
                         If m_oParameters.Count = 1 Then
-                            oDataInfo.YValue = oStockData.GetAverageVolume(nIndex, GetParameterValue(m_oParameters.ParameterList(0).Value))
+                            oDataInfo.YValue = oStockData.GetAverageVolume(nIndex, GetParameterValue(m_oParameters.Parameter(0).Value))
                             If m_oLineType <> LineType.Line Then oDataInfo.YValue2 = 0
                         End If
                     Case IndicatorType.Stochastic
                         If m_oParameters.Count = 3 Then
-                            oDataInfo.YValue = oStockData.GetFastStochastic(nIndex, GetParameterValue(m_oParameters.ParameterList(0).Value), GetParameterValue(m_oParameters.ParameterList(1).Value))
-                            oDataInfo.YValue2 = oStockData.GetSlowStochastic(nIndex, GetParameterValue(m_oParameters.ParameterList(0).Value), GetParameterValue(m_oParameters.ParameterList(1).Value), GetParameterValue(m_oParameters.ParameterList(2).Value))
+                            oDataInfo.YValue = oStockData.GetFastStochastic(nIndex, GetParameterValue(m_oParameters.Parameter(0).Value), GetParameterValue(m_oParameters.Parameter(1).Value))
+                            oDataInfo.YValue2 = oStockData.GetSlowStochastic(nIndex, GetParameterValue(m_oParameters.Parameter(0).Value), GetParameterValue(m_oParameters.Parameter(1).Value), GetParameterValue(m_oParameters.Parameter(2).Value))
                             ' Guide levels are stored as values so the label range always covers
                             ' them, even when the indicator stays between them.
                             oDataInfo.YSubValue = 80
@@ -106,31 +106,31 @@ Partial Public Class Chart
                         End If
                     Case IndicatorType.MACD
                         If m_oParameters.Count = 3 Then
-                            oDataInfo.YValue = oStockData.GetMACD(nIndex, GetParameterValue(m_oParameters.ParameterList(0).Value), GetParameterValue(m_oParameters.ParameterList(1).Value), 1)
-                            oDataInfo.YValue2 = oStockData.GetMACD(nIndex, GetParameterValue(m_oParameters.ParameterList(0).Value), GetParameterValue(m_oParameters.ParameterList(1).Value), GetParameterValue(m_oParameters.ParameterList(2).Value))
+                            oDataInfo.YValue = oStockData.GetMACD(nIndex, GetParameterValue(m_oParameters.Parameter(0).Value), GetParameterValue(m_oParameters.Parameter(1).Value), 1)
+                            oDataInfo.YValue2 = oStockData.GetMACD(nIndex, GetParameterValue(m_oParameters.Parameter(0).Value), GetParameterValue(m_oParameters.Parameter(1).Value), GetParameterValue(m_oParameters.Parameter(2).Value))
                         End If
                     Case IndicatorType.MACDHistogram
                         If m_oParameters.Count = 3 Then
-                            oDataInfo.YValue = oStockData.GetMACDHistogram(nIndex, GetParameterValue(m_oParameters.ParameterList(0).Value), GetParameterValue(m_oParameters.ParameterList(1).Value), GetParameterValue(m_oParameters.ParameterList(2).Value))
+                            oDataInfo.YValue = oStockData.GetMACDHistogram(nIndex, GetParameterValue(m_oParameters.Parameter(0).Value), GetParameterValue(m_oParameters.Parameter(1).Value), GetParameterValue(m_oParameters.Parameter(2).Value))
                             oDataInfo.YValue2 = 0
                         End If
                     Case IndicatorType.RSI
                         If m_oParameters.Count = 2 Then
-                            oDataInfo.YValue = oStockData.GetFastRSI(nIndex, GetParameterValue(m_oParameters.ParameterList(0).Value))
-                            oDataInfo.YValue2 = oStockData.GetSlowRSI(nIndex, GetParameterValue(m_oParameters.ParameterList(0).Value), GetParameterValue(m_oParameters.ParameterList(1).Value))
+                            oDataInfo.YValue = oStockData.GetFastRSI(nIndex, GetParameterValue(m_oParameters.Parameter(0).Value))
+                            oDataInfo.YValue2 = oStockData.GetSlowRSI(nIndex, GetParameterValue(m_oParameters.Parameter(0).Value), GetParameterValue(m_oParameters.Parameter(1).Value))
                             oDataInfo.YSubValue = 80
                             oDataInfo.YSubValue2 = 20
                         End If
                     Case IndicatorType.WilliamsR
                         If m_oParameters.Count = 1 Then
-                            oDataInfo.YValue = oStockData.GetWilliamsR(nIndex, GetParameterValue(m_oParameters.ParameterList(0).Value))
+                            oDataInfo.YValue = oStockData.GetWilliamsR(nIndex, GetParameterValue(m_oParameters.Parameter(0).Value))
                             If m_oLineType <> LineType.Line Then oDataInfo.YValue2 = 0
                             oDataInfo.YSubValue = -20
                             oDataInfo.YSubValue2 = -80
                         End If
                     Case IndicatorType.BollingerBands
                         If m_oParameters.Count = 1 Then
-                            Dim oBollingerBand As StockData.BollingerBandData = oStockData.GetBollingerBands(nIndex, GetParameterValue(m_oParameters.ParameterList(0).Value))
+                            Dim oBollingerBand As StockData.BollingerBandData = oStockData.GetBollingerBands(nIndex, GetParameterValue(m_oParameters.Parameter(0).Value))
                             If m_oLineType = LineType.Line Then
                                 oDataInfo.YValue = oBollingerBand.High
                                 oDataInfo.YValue2 = oBollingerBand.Middle
@@ -146,6 +146,15 @@ Partial Public Class Chart
                                     oDataInfo.YValue4 = oBollingerBand.High
                                 End If
                             End If
+                        End If
+                    Case IndicatorType.Analysis
+                        If m_oParameters.Count = 1 Then
+                            oDataInfo.YValue = oStockData.GetGrowth(nIndex, GetParameterValue(m_oParameters.Parameter(0).Value)) * 100
+                            oDataInfo.YSubValue = 0
+                        End If
+                    Case IndicatorType.Projection
+                        If m_oParameters.Count = 1 Then
+                            oDataInfo.YValue = oStockData.GetGrowthProjection(nIndex, GetParameterValue(m_oParameters.Parameter(0).Value)) * 100
                         End If
                     Case IndicatorType.Fibonacci
                         If m_oLineType = LineType.Line Then

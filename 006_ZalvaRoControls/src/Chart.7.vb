@@ -279,13 +279,15 @@ Partial Public Class Chart
             WilliamsR = 12
             BollingerBands = 13
             Fibonacci = 14
+            Analysis = 15
+            Projection = 16
         End Enum
 
         Private m_sName As String = ""
         Private m_sTitle As String = ""
         Private m_sTitleEx As String = ""
         Private m_oType As IndicatorType = IndicatorType.None
-        Private m_oClass As Investor.Class = Investor.Class.Basic
+        Private m_oClass As Investor.Class = Investor.Class.Beginner
 
         Private m_oLineType As LineType = LineType.None
         Private m_oLineStyle As LineStyle = LineStyle.Solid
@@ -341,7 +343,7 @@ Partial Public Class Chart
                 ' properties only after assigning Type, or the changes are overwritten.
                 m_oType = value
 
-                [Class] = Investor.Class.Basic
+                [Class] = Investor.Class.Beginner
                 Name = ""
                 Title = ""
                 TitleEx = ""
@@ -385,7 +387,7 @@ Partial Public Class Chart
                         Title = "Volume Accumulation/Distribution"
                         Color = Color.Green
                         Color2 = Color.Red
-                        [Class] = Investor.Class.Premium
+                        [Class] = Investor.Class.Intermediate
                         m_oLegendLabels.Add("N")
                     Case IndicatorType.RelativeVolume
                         Name = "RelVol"
@@ -393,7 +395,7 @@ Partial Public Class Chart
                         LineType = LineType.Bar
                         Color = Color.Green
                         Color2 = Color.Red
-                        [Class] = Investor.Class.Premium
+                        [Class] = Investor.Class.Intermediate
                         m_oLegendLabels.Add("N")
                     Case IndicatorType.MovingAverage
                         ' The order in which parameters are added sets the order of the values
@@ -422,7 +424,7 @@ Partial Public Class Chart
                         MinValue = 0
                         MaxValue = 100
                         IsGroup = True
-                        [Class] = Investor.Class.Professional
+                        [Class] = Investor.Class.Advanced
                         m_oLegendLabels.Add("F")
                         m_oLegendLabels.Add("S")
                     Case IndicatorType.MACD
@@ -434,7 +436,7 @@ Partial Public Class Chart
                         Color = Color.Blue
                         Color2 = Color.Red
                         IsGroup = True
-                        [Class] = Investor.Class.Professional
+                        [Class] = Investor.Class.Advanced
                         m_oLegendLabels.Add("F")
                         m_oLegendLabels.Add("S")
                     Case IndicatorType.MACDHistogram
@@ -446,7 +448,7 @@ Partial Public Class Chart
                         LineType = LineType.Bar
                         Color = Color.Blue
                         Color2 = Color.Red
-                        [Class] = Investor.Class.Professional
+                        [Class] = Investor.Class.Advanced
                         m_oLegendLabels.Add("N")
                     Case IndicatorType.WilliamsR
                         AddParameter(New ParameterItem("Period", CInt(14), GetType(Integer)))
@@ -457,7 +459,7 @@ Partial Public Class Chart
                         SubLineWidth = 1
                         MinValue = -100
                         MaxValue = 0
-                        [Class] = Investor.Class.Professional
+                        [Class] = Investor.Class.Advanced
                         m_oLegendLabels.Add("N")
                     Case IndicatorType.RSI
                         AddParameter(New ParameterItem("Period", CInt(14), GetType(Integer)))
@@ -471,7 +473,7 @@ Partial Public Class Chart
                         MinValue = 0
                         MaxValue = 100
                         IsGroup = True
-                        [Class] = Investor.Class.Professional
+                        [Class] = Investor.Class.Advanced
                         m_oLegendLabels.Add("F")
                         m_oLegendLabels.Add("S")
                     Case IndicatorType.BollingerBands
@@ -480,7 +482,7 @@ Partial Public Class Chart
                         Title = "Bollinger Bands"
                         Color = Color.Green
                         IsGroup = True
-                        [Class] = Investor.Class.Professional
+                        [Class] = Investor.Class.Advanced
                         m_oLegendLabels.Add("T")
                         m_oLegendLabels.Add("M")
                         m_oLegendLabels.Add("B")
@@ -490,7 +492,24 @@ Partial Public Class Chart
                         LineStyle = LineStyle.Dashed
                         Color = Color.DarkGray
                         IsGroup = True
-                        [Class] = Investor.Class.Premium
+                        [Class] = Investor.Class.Intermediate
+                    Case IndicatorType.Analysis
+                        ' Growth in percent over the period, around a zero line.
+                        AddParameter(New ParameterItem("Period", CInt(20), GetType(Integer)))
+                        Name = "Analysis"
+                        Title = "Growth Analysis"
+                        Color = Color.Green
+                        SubLineStyle = LineStyle.Dashed
+                        SubLineWidth = 1
+                        m_oLegendLabels.Add("N")
+                    Case IndicatorType.Projection
+                        ' Growth in percent that the average move projects over the period.
+                        AddParameter(New ParameterItem("Period", CInt(20), GetType(Integer)))
+                        Name = "Projection"
+                        Title = "Growth Projection"
+                        LineStyle = LineStyle.Dashed
+                        Color = Color.Orange
+                        m_oLegendLabels.Add("N")
                 End Select
 
                 ' TitleEx was cleared above, so it is always rebuilt here from Title and the

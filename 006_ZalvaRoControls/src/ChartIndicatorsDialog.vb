@@ -298,8 +298,8 @@ Public Class ChartIndicatorsDialog
                     oRow.Add(nChartNum)
                     oRow.Add(oControl.GetRowValue(nRow, 0))
                     oRow.Add(oControl.GetRowValue(nRow, 1))
-                    oRow.Add(CType(oControl.GetRowValue(nRow, 2), Color).ToInt)
-                    oRow.Add(CType(oControl.GetRowValue(nRow, 3), Color).ToInt)
+                    oRow.Add(ColorTranslatorEx.ToInt(CType(oControl.GetRowValue(nRow, 2), Color)))
+                    oRow.Add(ColorTranslatorEx.ToInt(CType(oControl.GetRowValue(nRow, 3), Color)))
                     oRow.Add(oControl.GetRowValue(nRow, 4))
                     oRow.Add(CType(oControl.GetRowValue(nRow, 5), ParameterList).GetString)
                     oRow.Add("")
@@ -367,8 +367,8 @@ Public Class ChartIndicatorsDialog
                     Dim oIndicator As Chart.Indicator.IndicatorType = CInt(oDatabase.Table.GetValue(nRow, 1))
                     Dim oType As Chart.LineType = CInt(oDatabase.Table.GetValue(nRow, 2))
                     ' Colours are stored as Int32 through the ToInt/FromInt pair used in Save.
-                    Dim cColor As Color = CInt(oDatabase.Table.GetValue(nRow, 3)).FromInt
-                    Dim cColor2 As Color = CInt(oDatabase.Table.GetValue(nRow, 4)).FromInt
+                    Dim cColor As Color = ColorTranslatorEx.FromInt(CInt(oDatabase.Table.GetValue(nRow, 3)))
+                    Dim cColor2 As Color = ColorTranslatorEx.FromInt(CInt(oDatabase.Table.GetValue(nRow, 4)))
                     Dim nWidth As Integer = CInt(oDatabase.Table.GetValue(nRow, 5))
 
                     Dim oParams As New ParameterList(oDatabase.Table.GetValue(nRow, 6).ToString)

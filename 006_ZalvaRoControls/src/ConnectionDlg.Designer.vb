@@ -22,7 +22,7 @@ Partial Class ConnectionDlg
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-	Dim resources As System.Resources.ComponentResourceManager = New System.Resources.ComponentResourceManager(GetType(ConnectionDlg))
+	Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(ConnectionDlg))
 	Me.lblStatus = New System.Windows.Forms.Label
 	Me.PictureBox1 = New System.Windows.Forms.PictureBox
 	Me.btnCancel = New System.Windows.Forms.Button

@@ -46,7 +46,7 @@ Public Class InvestmentDetail
 
                 ' Short sells show the short-selling risk figure, so the label and the bar always
                 ' use the same rating.
-                If m_oData.ProfileData.PickTradeType = StockData.TradeType.ShortSell Then
+                If m_oData.ProfileData.PickTradeType = StockData.TradeType.Short Then
                     lblRisk.Text = Formatter.GetRisk(m_oData.ProfileData.ShortRiskRating)
                     rbRisk.Value = m_oData.ProfileData.ShortRiskRating
                 Else

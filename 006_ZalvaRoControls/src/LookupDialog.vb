@@ -261,6 +261,28 @@ Public Class LookupDialog
     Private Delegate Sub LoadData_Delegate()
 
     '===================================================================
+    'Event Handler: LookupDialog_Load
+    'Loads the lists on a ThreadHandler while the form is still hidden.
+    '===================================================================
+    Private Sub LookupDialog_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+
+        oThreadHandler = New ThreadHandler(AddressOf LoadData, ThreadHandler.StatusType.Standard)
+        oThreadHandler.Start("Loading Investments...")
+
+    End Sub
+
+    '===================================================================
+    'Method: Search
+    'Runs RunSearch on a ThreadHandler
+    '===================================================================
+    Private Sub Search()
+
+        oThreadHandler = New ThreadHandler(AddressOf RunSearch, ThreadHandler.StatusType.Standard)
+        oThreadHandler.Start("Searching...")
+
+    End Sub
+
+    '===================================================================
     'Method: RunSearch
     'Searches for investments given certain criteria
     '===================================================================

@@ -60,9 +60,9 @@ Public Class ParameterDialog
 
                 For nIndex As Integer = 0 To m_oList.Count - 1
 
-                    If oSetting.Name = m_oList.ParameterList(nIndex).Name Then
+                    If oSetting.Name = m_oList.Parameter(nIndex).Name Then
 
-                        m_oList.ParameterList(nIndex).Value = oSetting.Value
+                        m_oList.Parameter(nIndex).Value = oSetting.Value
 
                         Exit For
 

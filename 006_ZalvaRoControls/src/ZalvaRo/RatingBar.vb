@@ -4,7 +4,7 @@ Imports ZalvaRo.Controls
 Imports System.Drawing
 Imports ZalvaRo.Objects
 
-Namespace Global.ZalvaRo
+Namespace Global.ZalvaRo.Controls
 Public Class RatingBar
 	Inherits PictureBox
 
