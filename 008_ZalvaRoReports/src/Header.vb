@@ -79,7 +79,7 @@ Public Class Header
                 rcHeader.Y = 0
                 rcHeader.Width = nInnerSize
                 rcHeader.Height = nInnerHeight
-                dc.DrawText(rcHeader, m_sTitle, New Font("Arial", 10, FontStyle.Bold), Black, Transparent, DrawingEx.TextSizingType.MINIMUM, DrawingEx.HorizontalAlignment.LEFT, DrawingEx.VerticalAlignment.MIDDLE)
+                dc.DrawText(rcHeader, m_sTitle, New Font("Arial", 10, FontStyle.Bold), Black, Transparent, DrawingEx.TextSizingType.Default, DrawingEx.HorizontalAlignment.LEFT, DrawingEx.VerticalAlignment.MIDDLE)
                 'SUB HEADER
                 Dim rcSubHeader As New RectangleF
                 rcSubHeader.X = 0
@@ -87,7 +87,7 @@ Public Class Header
                 rcSubHeader.Y = rcHeader.Bottom
                 rcSubHeader.Width = nInnerSize
                 rcSubHeader.Height = nInnerHeight
-                dc.DrawText(rcSubHeader, m_sSubTitle, New Font("Arial", 9, FontStyle.Regular), Gray, Transparent, DrawingEx.TextSizingType.MINIMUM, DrawingEx.HorizontalAlignment.LEFT, DrawingEx.VerticalAlignment.MIDDLE)
+                dc.DrawText(rcSubHeader, m_sSubTitle, New Font("Arial", 9, FontStyle.Regular), Gray, Transparent, DrawingEx.TextSizingType.Default, DrawingEx.HorizontalAlignment.LEFT, DrawingEx.VerticalAlignment.MIDDLE)
 
             End With
         End If

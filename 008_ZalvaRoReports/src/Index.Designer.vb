@@ -36,8 +36,8 @@ Partial Class Index
       Me.ListCtrl.AllowUserToResizeColumns = False
       Me.ListCtrl.AllowUserToResizeRows = False
       Me.ListCtrl.AlternateColor = System.Drawing.Color.Transparent
-      Me.ListCtrl.AutoCursorMode = ZalvaRo.Controls.ReportList.AutoCursor.HAND
-      Me.ListCtrl.AutoSelectionMode = ZalvaRo.Controls.ReportList.AutoSelection.CELL
+      Me.ListCtrl.AutoCursorMode = ZalvaRo.Controls.ReportList.AutoCursor.None
+      Me.ListCtrl.AutoSelectionMode = ZalvaRo.Controls.ReportList.AutoSelection.First
       Me.ListCtrl.BackgroundColor = System.Drawing.Color.White
       Me.ListCtrl.BorderStyle = System.Windows.Forms.BorderStyle.None
       Me.ListCtrl.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.DisableResizing

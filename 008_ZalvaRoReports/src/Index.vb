@@ -35,8 +35,8 @@ Public Class Index
         ListCtrl.Selectable = False
 
         ' Both columns take a width of 50, and only the Name column is bold.
-        ListCtrl.AddColumn("Name", ZalvaRo.Controls.ReportList.ColumnType.FIELD, GetType(String), 50, True, New ZalvaRo.Controls.ReportList.CellStyle(FontStyle.Bold))
-        ListCtrl.AddColumn("Value", ZalvaRo.Controls.ReportList.ColumnType.FIELD, GetType(String), 50, True, Nothing)
+        ListCtrl.AddColumn("Name", ZalvaRo.Controls.ReportList.ColumnType.Label, GetType(String), 50, True, New ZalvaRo.Controls.ReportList.CellStyle(FontStyle.Bold))
+        ListCtrl.AddColumn("Value", ZalvaRo.Controls.ReportList.ColumnType.Label, GetType(String), 50, True, Nothing)
 
     End Sub
 

@@ -135,14 +135,14 @@ Public Class Industry
                 rcHeader.Y = m_nMargin
                 rcHeader.Width = nInnerSize
                 rcHeader.Height = 20
-                dc.DrawText(rcHeader, m_sIndustry, New Font("Arial", 10, FontStyle.Bold), Black, Transparent, DrawingEx.TextSizingType.MINIMUM, DrawingEx.HorizontalAlignment.LEFT, DrawingEx.VerticalAlignment.MIDDLE)
+                dc.DrawText(rcHeader, m_sIndustry, New Font("Arial", 10, FontStyle.Bold), Black, Transparent, DrawingEx.TextSizingType.Default, DrawingEx.HorizontalAlignment.LEFT, DrawingEx.VerticalAlignment.MIDDLE)
                 'SUB HEADER
                 Dim rcSubHeader As New RectangleF
                 rcSubHeader.X = m_nMargin
                 rcSubHeader.Y = rcHeader.Bottom
                 rcSubHeader.Width = nInnerSize
                 rcSubHeader.Height = 20
-                dc.DrawText(rcSubHeader, m_sSector, New Font("Arial", 9, FontStyle.Regular), Gray, Transparent, DrawingEx.TextSizingType.MINIMUM, DrawingEx.HorizontalAlignment.LEFT, DrawingEx.VerticalAlignment.MIDDLE)
+                dc.DrawText(rcSubHeader, m_sSector, New Font("Arial", 9, FontStyle.Regular), Gray, Transparent, DrawingEx.TextSizingType.Default, DrawingEx.HorizontalAlignment.LEFT, DrawingEx.VerticalAlignment.MIDDLE)
 
                 ' Set after the header text is drawn, so the cap applies only to the four
                 ' boxes.

@@ -37,8 +37,8 @@ Partial Class Profile
 		Me.ListCtrl.AllowUserToDeleteRows = False
 		Me.ListCtrl.AllowUserToResizeColumns = False
 		Me.ListCtrl.AllowUserToResizeRows = False
-		Me.ListCtrl.AutoCursorMode = ZalvaRo.Controls.ReportList.AutoCursor.Pointer
-		Me.ListCtrl.AutoSelectionMode = ZalvaRo.Controls.ReportList.AutoSelection.FirstCell
+		Me.ListCtrl.AutoCursorMode = ZalvaRo.Controls.ReportList.AutoCursor.None
+		Me.ListCtrl.AutoSelectionMode = ZalvaRo.Controls.ReportList.AutoSelection.First
 		Me.ListCtrl.BackgroundColor = System.Drawing.Color.White
 		Me.ListCtrl.BorderStyle = System.Windows.Forms.BorderStyle.None
 		Me.ListCtrl.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.DisableResizing

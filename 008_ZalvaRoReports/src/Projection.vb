@@ -139,12 +139,12 @@ Public Class Projection
 
       Dim rtCompany As New RectangleF(10, 10, width, height)
       drw.DrawText(rtCompany, m_sCompany, New Font("Arial", 10, FontStyle.Bold), Color.Black, Color.Transparent, _
-        DrawingEx.TextSizingType.AutoEllipsis, DrawingEx.HorizontalAlignment.Left, DrawingEx.VerticalAlignment.Center)
+        DrawingEx.TextSizingType.Default, DrawingEx.HorizontalAlignment.Left, DrawingEx.VerticalAlignment.Middle)
 
       ' /// Draw symbol
       Dim rtSymbol As New RectangleF(10, rtCompany.Bottom, width, height)
       drw.DrawText(rtSymbol, m_sSymbol, New Font("Arial", 9, FontStyle.Regular), Color.Gray, Color.Transparent, _
-        DrawingEx.TextSizingType.AutoEllipsis, DrawingEx.HorizontalAlignment.Left, DrawingEx.VerticalAlignment.Center)
+        DrawingEx.TextSizingType.Default, DrawingEx.HorizontalAlignment.Left, DrawingEx.VerticalAlignment.Middle)
 
       ' /// Draw projections
       drw.MaxFontHeight = 40
@@ -161,7 +161,7 @@ Public Class Projection
       rtPrice1Mo.Height = height
       drw.DrawTextBox(rtPrice1Mo, "Proj. Price (1-Month)", Formatter.FormatNumber(m_nProjPrice1Mo, 2, False, 0), _
                      Double.NaN, Color.FromArgb(80, 80, 80), Color.WhiteSmoke, Color.Black, Color.White, Color.Silver, 1, _
-                      DrawingEx.HorizontalAlignment.Center, DrawingEx.VerticalAlignment.Center, 20, m_nMargin)
+                      DrawingEx.HorizontalAlignment.Center, DrawingEx.VerticalAlignment.Middle, 20, m_nMargin)
 
       Dim rtGrowth1Mo As New RectangleF
       rtGrowth1Mo.X = rtPrice1Mo.Right + m_nMargin
@@ -170,7 +170,7 @@ Public Class Projection
       rtGrowth1Mo.Height = rtPrice1Mo.Height
       drw.DrawTextBox(rtGrowth1Mo, "Proj. Growth (1-Month)", Formatter.GetGrowth(m_nProjGrowth1Mo, 2, 100, 0), _
                      Double.NaN, Color.Green, Color.MintCream, ColorTranslatorEx.FromNumericValue(m_nProjGrowth1Mo, False), _
-                     Color.White, Color.DarkSeaGreen, 1, DrawingEx.HorizontalAlignment.Center, DrawingEx.VerticalAlignment.Center, 20, m_nMargin)
+                     Color.White, Color.DarkSeaGreen, 1, DrawingEx.HorizontalAlignment.Center, DrawingEx.VerticalAlignment.Middle, 20, m_nMargin)
 
       Dim rtPrice1Yr As New RectangleF
       rtPrice1Yr.X = 10
@@ -179,7 +179,7 @@ Public Class Projection
       rtPrice1Yr.Height = height
       drw.DrawTextBox(rtPrice1Yr, "Proj. Price (1-Year)", Formatter.FormatNumber(m_nProjPrice1Yr, 2, True, 0), _
                      Double.NaN, Color.FromArgb(80, 80, 80), Color.WhiteSmoke, Color.Black, Color.White, Color.Silver, 1, _
-                     DrawingEx.HorizontalAlignment.Center, DrawingEx.VerticalAlignment.Center, 20, m_nMargin)
+                     DrawingEx.HorizontalAlignment.Center, DrawingEx.VerticalAlignment.Middle, 20, m_nMargin)
 
       Dim rtGrowth1Yr As New RectangleF
       rtGrowth1Yr.X = rtPrice1Yr.Right + m_nMargin
@@ -188,7 +188,7 @@ Public Class Projection
       rtGrowth1Yr.Height = rtPrice1Mo.Height
       drw.DrawTextBox(rtGrowth1Yr, "Proj. Growth (1-Year)", Formatter.GetGrowth(m_nProjGrowth1Yr, 2, 100, 0), _
                      Double.NaN, Color.Green, Color.MintCream, ColorTranslatorEx.FromNumericValue(m_nProjGrowth1Yr, False), _
-                     Color.White, Color.DarkSeaGreen, 1, DrawingEx.HorizontalAlignment.Center, DrawingEx.VerticalAlignment.Center, 20, m_nMargin)
+                     Color.White, Color.DarkSeaGreen, 1, DrawingEx.HorizontalAlignment.Center, DrawingEx.VerticalAlignment.Middle, 20, m_nMargin)
 
 
     End If

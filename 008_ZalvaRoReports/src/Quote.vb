@@ -47,9 +47,9 @@ Public Class Quote
     ListCtrl.RowHeadersVisible = False
     ListCtrl.Selectable = False
 
-    ListCtrl.AddColumn("Name", ReportList.ColumnType.TextBox, GetType(String), 50, True, _
+    ListCtrl.AddColumn("Name", ReportList.ColumnType.Label, GetType(String), 50, True, _
       New ReportList.CellStyle(FontStyle.Bold))
-    ListCtrl.AddColumn("Value", ReportList.ColumnType.TextBox, GetType(String), 50, True, _
+    ListCtrl.AddColumn("Value", ReportList.ColumnType.Label, GetType(String), 50, True, _
       Nothing)
 
   End Sub

@@ -103,7 +103,7 @@ Public Class Rating
         dc.DrawTextBox(rcOverall, "Overall Rating", ZalvaRo.Objects.Formatter.GetGrade(m_nOverall),
             m_nOverall, Color.Green, Color.MintCream, ColorTranslatorEx.FromRatingValue(m_nOverall, False),
             Color.White, Color.DarkSeaGreen, 1, DrawingEx.HorizontalAlignment.Center,
-            DrawingEx.VerticalAlignment.Center, 15, m_nMargin)
+            DrawingEx.VerticalAlignment.Middle, 15, m_nMargin)
         Dim rcOverallStrength As RectangleF = New RectangleF()
         rcOverallStrength.X = rcOverall.Right + m_nMargin
         rcOverallStrength.Y = 10
@@ -114,7 +114,7 @@ Public Class Rating
             ZalvaRo.Objects.Formatter.GetStrength(m_nOverall).Replace(" ", vbCrLf),
             Double.NaN, Color.FromArgb(80, 80, 80), Color.WhiteSmoke, ColorTranslatorEx.FromRatingValue(m_nOverall, _
             False), Color.White, Color.Silver, 1, DrawingEx.HorizontalAlignment.Center,
-            DrawingEx.VerticalAlignment.Center, 15, m_nMargin)
+            DrawingEx.VerticalAlignment.Middle, 15, m_nMargin)
         Dim rcRating As RectangleF = New RectangleF()
         rcRating.X = rcOverall.X
         rcRating.Y = rcOverall.Bottom + m_nMargin

@@ -213,7 +213,7 @@ Partial Class ReportView
         Me.Industry.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Industry.Growth1Mo = System.Double.NaN
         Me.Industry.Growth1Yr = System.Double.NaN
-        Me.Industry.IndustryName = ""
+        Me.Industry.Industry = ""
         Me.Industry.Location = New System.Drawing.Point(0, 0)
         Me.Industry.Name = "Industry"
         Me.Industry.Rank = 0

@@ -306,7 +306,7 @@ Public Class ReportView
                 TabCtrl.TabPages.Add(tpEarnings)
             End If
             If m_oData.Type = StockData.InvestmentType.Stock Then
-                Industry.IndustryName = m_oData.Industry
+                Industry.Industry = m_oData.Industry
                 Industry.Sector = m_oData.Sector
                 ' CInt rounds to the nearest whole number with halves going to even, so a rank of
                 ' 12.5 shows as 12.

@@ -33,8 +33,8 @@ Public Class Statistics
         ListCtrl.ColumnHeadersVisible = False
         ListCtrl.RowHeadersVisible = False
         ListCtrl.Selectable = False
-        ListCtrl.AddColumn("Name", ZalvaRo.Controls.ReportList.ColumnType.type_text, GetType(String), 50, True, Nothing)
-        ListCtrl.AddColumn("Value", ZalvaRo.Controls.ReportList.ColumnType.type_text, GetType(String), 50, True, Nothing)
+        ListCtrl.AddColumn("Name", ZalvaRo.Controls.ReportList.ColumnType.Label, GetType(String), 50, True, Nothing)
+        ListCtrl.AddColumn("Value", ZalvaRo.Controls.ReportList.ColumnType.Label, GetType(String), 50, True, Nothing)
     End Sub 'New
 
     ''' <summary>Fills header, growth section with data.</summary>
