@@ -418,7 +418,7 @@ Public Class AppHandler
 
         'SAVE NO-SHOW IF SPECIFIED
         oRegistry.SubDir = m_sRegSettings
-        If oRegistry.IsOpen Then oRegistry.SetValue("ShowWelcome", Not oWelcomeDlg.IsNoShow, RegistryHandler.ValueType.Object)
+        If oRegistry.IsOpen Then oRegistry.SetValue("ShowWelcome", Not oWelcomeDlg.IsNoShow, RegistryHandler.ValueType.Default)
 
         'SHOW HELP IF SPECIFIED
         If oResults = System.Windows.Forms.DialogResult.OK Then
@@ -433,7 +433,7 @@ Public Class AppHandler
 
         'SAVE NO-SHOW
         oRegistry.SubDir = m_sRegSettings
-        If oRegistry.IsOpen Then oRegistry.SetValue("ShowRelease", False, RegistryHandler.ValueType.Object)
+        If oRegistry.IsOpen Then oRegistry.SetValue("ShowRelease", False, RegistryHandler.ValueType.Default)
     End Sub
 
     Private Sub ShowSplashDialog()
@@ -496,7 +496,7 @@ Public Class AppHandler
             If oResults = Windows.Forms.DialogResult.OK Then
                 'SET SHOW RELEASE NOTES
                 oRegistry.SubDir = m_sRegSettings
-                If oRegistry.IsOpen Then oRegistry.SetValue("ShowRelease", True, RegistryHandler.ValueType.Object)
+                If oRegistry.IsOpen Then oRegistry.SetValue("ShowRelease", True, RegistryHandler.ValueType.Default)
 
                 'CLOSE PROGRAM
                 Close(True)
@@ -883,7 +883,7 @@ Public Class AppHandler
 
 #Region "Program Launcher"
     Public Sub Open(ByVal sAppName As String, ByVal ParamArray oParams() As String)
-        Dim oProgram As Program = oAppLoader.Item(sAppName)
+        Dim oProgram As Program = oAppLoader.Prog(sAppName)
         If Not IsNothing(oProgram) Then
             oProgram.ClearParameters()
             For Each sParam As String In oParams
@@ -967,7 +967,7 @@ Public Class AppHandler
             oWnd.Title = oProg.Group()
             AddHandler oWnd.OnWaitComplete, AddressOf OnProgramWaitComplete
             Dim oThreadStart As ThreadStart = New ThreadStart(AddressOf oWnd.WaitForWindowToLoad)
-            oThreadHandler = New ThreadHandler(oThreadStart, ThreadHandler.StatusType.Wait)
+            oThreadHandler = New ThreadHandler(oThreadStart, ThreadHandler.StatusType.Standard)
             oThreadHandler.AllowCancel = False
             oThreadHandler.Start("Loading " & oProg.Title & ".. Please wait..")
         End If

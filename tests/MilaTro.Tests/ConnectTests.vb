@@ -13,7 +13,7 @@ Public Class ConnectTests
     End Sub
 
     Private Function GetServer() As Server
-        Return New Server With {.ServerURL = m_oStub.URL, .ServiceURL = m_oStub.URL}
+        Return New Server
     End Function
 
     <Fact>

@@ -3,6 +3,9 @@ Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
 
+' The tests share the registry, the settings files and the stand-in's port: one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Starts the stand-in servers of stubs/DataServer on a free loopback port for the tests that
 ''' need them, and stops them at the end.
@@ -15,12 +18,19 @@ Public Class StubServer
     Public ReadOnly Property Port As Integer
     Public ReadOnly Property URL As String
 
+    ''' <summary>on the port of the data server that the tests' settings name</summary>
     Public Sub New()
-        Port = GetFreePort()
-        URL = "http://127.0.0.1:" & Port
+        URL = System.Configuration.ConfigurationManager.AppSettings("ServerURL")
+        Port = New Uri(URL).Port
         m_oProcess = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(RootPath, "stubs", "DataServer", "bin", "Debug", "net48", "DataServer.exe") & """ " & Port) With {.UseShellExecute = False, .RedirectStandardOutput = True})
         ' the stand-in says so once it listens
         m_oProcess.StandardOutput.ReadLine()
+    End Sub
+
+    ''' <summary>stops it at once; a test starts it again as needed</summary>
+    Public Sub [Stop]()
+        If Not m_oProcess.HasExited Then m_oProcess.Kill()
+        m_oProcess.WaitForExit()
     End Sub
 
     Public Shared Function GetFreePort() As Integer
@@ -42,7 +52,7 @@ Public Class StubServer
     End Property
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If Not m_oProcess.HasExited Then m_oProcess.Kill()
+        [Stop]()
     End Sub
 
 End Class
