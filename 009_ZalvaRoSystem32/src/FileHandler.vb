@@ -185,11 +185,8 @@ Public Class FileHandler
     ''' <remarks>Make sure that Foldername, and PathFilename properties are set before calling this method.</remarks>
     ''' -----------------------------------------------------------------------------
     Public Sub CreateFolder()
-        ' Set default directory.
-        System.IO.Directory.SetCurrentDirectory(GetDir())
-        ' Create folder.
-        System.IO.Directory.CreateDirectory(m_sFolder)
-        System.IO.Directory.CreateDirectory(m_sFolder)
+        ' Create folder under the root directory; the current directory stays as it is.
+        System.IO.Directory.CreateDirectory(MyFilePath(False))
     End Sub
 
     ''' -----------------------------------------------------------------------------

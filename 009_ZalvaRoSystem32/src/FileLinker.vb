@@ -40,6 +40,10 @@ Public Class FileLinker
             ' Attempt to start the process.
             Process.Start(oPInfo)
             bIsSuccess = True
+        Catch ex As System.ComponentModel.Win32Exception When Environment.OSVersion.Platform = PlatformID.Unix AndAlso sFilePath <> "xdg-open"
+            ' Mono's shell execute hands no web page or document to an opener of its own: give it
+            ' to the desktop's.
+            bIsSuccess = Load("xdg-open", """" & sFilePath & """ " & sArguments, oWindowStyle)
         Catch ex As Exception
             ' Trap all exceptions.
         End Try
