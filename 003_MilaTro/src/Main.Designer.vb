@@ -653,8 +653,8 @@ Partial Class Main
         Me.ReportDataView.AllowUserToResizeColumns = False
         Me.ReportDataView.AllowUserToResizeRows = False
         Me.ReportDataView.AlternateColor = System.Drawing.Color.Transparent
-        Me.ReportDataView.AutoCursorMode = ZalvaRo.Controls.ReportList.AutoCursor.Hand
-        Me.ReportDataView.AutoSelectionMode = ZalvaRo.Controls.ReportList.AutoSelection.Row
+        Me.ReportDataView.AutoCursorMode = ZalvaRo.Controls.ReportList.AutoCursor.None
+        Me.ReportDataView.AutoSelectionMode = ZalvaRo.Controls.ReportList.AutoSelection.Index
         Me.ReportDataView.BackgroundColor = System.Drawing.Color.White
         Me.ReportDataView.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.ReportDataView.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.DisableResizing

@@ -118,7 +118,7 @@ Public Class Main
 
                 AddHandler Me.oApp.Server.Complete, AddressOf AnalyzeCompleted
                 ' The IIf result is Object, so it is cast back to StatusType.
-                Me.oThreadHandler = New ThreadHandler(AddressOf Me.oApp.Server.GetData, CType(IIf(bShowStatus, ThreadHandler.StatusType.Both, ThreadHandler.StatusType.Form), ThreadHandler.StatusType))
+                Me.oThreadHandler = New ThreadHandler(AddressOf Me.oApp.Server.GetData, CType(IIf(bShowStatus, ThreadHandler.StatusType.Connection, ThreadHandler.StatusType.None), ThreadHandler.StatusType))
                 Me.oThreadHandler.Start(String.Format("Analyzing ({0})...", Me.txtSymbol.Text.ToUpper))
             ElseIf (bShowStatus) Then
                 ' If authorization succeeds but the app is still offline, the recursive call asks
@@ -149,7 +149,7 @@ Public Class Main
                 Me.InitializeServer()
 
                 AddHandler Me.oApp.Server.Complete, AddressOf AnalyzeMarketCompleted
-                Me.oThreadHandler = New ThreadHandler(AddressOf Me.oApp.Server.GetData, CType(IIf(bShowStatus, ThreadHandler.StatusType.Both, ThreadHandler.StatusType.Form), ThreadHandler.StatusType))
+                Me.oThreadHandler = New ThreadHandler(AddressOf Me.oApp.Server.GetData, CType(IIf(bShowStatus, ThreadHandler.StatusType.Connection, ThreadHandler.StatusType.None), ThreadHandler.StatusType))
                 Me.oThreadHandler.Start(String.Format("Analyzing ({0})...", CType(Me.cbbIndexes.SelectedItem, ListItem).Name))
             ElseIf (bShowStatus) Then
                 If (Messenger.ShowMessage("This feature is Not available in Offline mode! Would you like to try to connect?", Messenger.MessageType.Question, Messenger.ButtonType.YesNo) = Windows.Forms.DialogResult.Yes) Then
@@ -177,7 +177,7 @@ Public Class Main
             Me.InitializeServer()
 
             AddHandler Me.oApp.Server.Complete, AddressOf LoadMarketCompleted
-            Me.oThreadHandler = New ThreadHandler(AddressOf Me.oApp.Server.GetData, CType(IIf(bShowStatus, ThreadHandler.StatusType.Both, ThreadHandler.StatusType.Form), ThreadHandler.StatusType))
+            Me.oThreadHandler = New ThreadHandler(AddressOf Me.oApp.Server.GetData, CType(IIf(bShowStatus, ThreadHandler.StatusType.Connection, ThreadHandler.StatusType.None), ThreadHandler.StatusType))
             Me.oThreadHandler.Start()
         ElseIf (bShowStatus) Then
             If (Messenger.ShowMessage("This feature is Not available in Offline mode! Would you like to try to connect?", Messenger.MessageType.Question, Messenger.ButtonType.YesNo) = Windows.Forms.DialogResult.Yes) Then
@@ -212,7 +212,7 @@ Public Class Main
                 Me.ReportListView.Enabled = False
                 Me.ReportDataView.Enabled = False
 
-                Me.oThreadHandler = New ThreadHandler(AddressOf Me.oApp.Server.GetData, CType(IIf(bShowStatus, ThreadHandler.StatusType.Both, ThreadHandler.StatusType.Form), ThreadHandler.StatusType))
+                Me.oThreadHandler = New ThreadHandler(AddressOf Me.oApp.Server.GetData, CType(IIf(bShowStatus, ThreadHandler.StatusType.Connection, ThreadHandler.StatusType.None), ThreadHandler.StatusType))
                 Me.oThreadHandler.Start(String.Format("Loading Report ({0})...", oReport.Title))
             ElseIf (bShowStatus) Then
                 If (Messenger.ShowMessage("This feature is Not available in Offline mode! Would you like to try to connect?", Messenger.MessageType.Question, Messenger.ButtonType.YesNo) = Windows.Forms.DialogResult.Yes) Then
@@ -252,7 +252,7 @@ Public Class Main
             Me.InitializeServer()
 
             AddHandler Me.oApp.Server.Complete, AddressOf SearchCompleted
-            Me.oThreadHandler = New ThreadHandler(AddressOf Me.oApp.Server.GetData, CType(IIf(bShowStatus, ThreadHandler.StatusType.Both, ThreadHandler.StatusType.Form), ThreadHandler.StatusType))
+            Me.oThreadHandler = New ThreadHandler(AddressOf Me.oApp.Server.GetData, CType(IIf(bShowStatus, ThreadHandler.StatusType.Connection, ThreadHandler.StatusType.None), ThreadHandler.StatusType))
             Me.oThreadHandler.Start("Screening Investments...")
         ElseIf (bShowStatus) Then
             If (Messenger.ShowMessage("This feature is Not available in Offline mode! Would you like to try to connect?", Messenger.MessageType.Question, Messenger.ButtonType.YesNo) = Windows.Forms.DialogResult.Yes) Then
@@ -378,7 +378,7 @@ Public Class Main
             ' The registry holds a position in this list, not an index ID. It selects the right
             ' index only while the Indexes data keeps the same row order. Position 0 is the "None"
             ' entry.
-            Me.cbbIndexes.SelectedIndex = CInt(Me.oApp.Registry.GetValue("Market_Index", 0, RegistryHandler.ValueType.Normal))
+            Me.cbbIndexes.SelectedIndex = CInt(Me.oApp.Registry.GetValue("Market_Index", 0, RegistryHandler.ValueType.Default))
         End If
 
         Me.oApp.Options.AddGroup("General")
@@ -388,12 +388,12 @@ Public Class Main
 
         Me.oApp.Options.AddSubGroup("Analyzation", True)
         If (Not IsNothing(Me.dbInvestmentTypes)) Then
-            Me.oApp.Options.AddSetting("Default Investment", "Lookup_InvestmentType", OptionList.SettingType.List, "Stock", False, True, OptionList.FromData(Me.dbInvestmentTypes.DataSource, "Name"))
+            Me.oApp.Options.AddSetting("Default Investment", "Lookup_InvestmentType", OptionList.SettingType.String, "Stock", False, True, OptionList.FromData(Me.dbInvestmentTypes.DataSource, "Name"))
         End If
         If (Not IsNothing(Me.dbMarkets)) Then
-            Me.oApp.Options.AddSetting("Market", "Lookup_Market", OptionList.SettingType.List, "United States", False, True, OptionList.FromData(Me.dbMarkets.DataSource, "Name"))
+            Me.oApp.Options.AddSetting("Market", "Lookup_Market", OptionList.SettingType.String, "United States", False, True, OptionList.FromData(Me.dbMarkets.DataSource, "Name"))
         End If
-        Me.oApp.Options.AddSetting("Auto Complete", "Analyze_AutoComplete", OptionList.SettingType.CheckBox, True, True, True)
+        Me.oApp.Options.AddSetting("Auto Complete", "Analyze_AutoComplete", OptionList.SettingType.Boolean, True, True, True)
     End Sub
 
     ''' <summary>
@@ -447,7 +447,7 @@ Public Class Main
             oChartView.ShowXAxisLabels = False
 
             oSeries = New Chart.ChartSeries
-            oSeries.IndicatorType = Chart.Indicator.IndicatorType.Stock
+            oSeries.IndicatorType = Chart.Indicator.IndicatorType.Price
             oChartView.AddSeries(oSeries)
 
             Me.ctlChart.AddChart(oChartView)
@@ -490,7 +490,7 @@ Public Class Main
                 oChartView.ShowXAxisLabels = False
 
                 oSeries = New Chart.ChartSeries
-                oSeries.IndicatorType = Chart.Indicator.IndicatorType.Stock
+                oSeries.IndicatorType = Chart.Indicator.IndicatorType.Price
                 oChartView.AddSeries(oSeries)
 
                 Me.ctlMarketChart.AddChart(oChartView)
@@ -577,7 +577,7 @@ Public Class Main
                 End If
 
                 Me.ReportDataView.SelectionMode = DataGridViewSelectionMode.FullRowSelect
-                Me.ReportDataView.AutoSelectionMode = ReportList.AutoSelection.Row
+                Me.ReportDataView.AutoSelectionMode = ReportList.AutoSelection.Index
                 Me.ReportDataView.RowHeadersVisible = False
                 Me.ReportDataView.AllowUserToResizeColumns = True
             End If
@@ -800,7 +800,7 @@ Public Class Main
 
     Private Sub cbbIndexes_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbbIndexes.SelectedIndexChanged
         ' The position is saved on every change, including when InitializeSettings restores it.
-        Me.oApp.Registry.SetValue("Market_Index", Me.cbbIndexes.SelectedIndex, RegistryHandler.ValueType.Normal)
+        Me.oApp.Registry.SetValue("Market_Index", Me.cbbIndexes.SelectedIndex, RegistryHandler.ValueType.Default)
     End Sub
 
     Private Sub cbbReportGroups_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbbReportGroups.SelectedIndexChanged
@@ -923,25 +923,25 @@ Public Class Main
             Me.MainTab.SelectTab(3)
 
             Me.ReportDataView.LoadColumnsFromDataObject(oReport.Data, "RowNum", "InvestmentID", "InvestmentTypeID", "ReportInvestmentID", "ReportUpdateID", "ReportID")
-            Me.ReportDataView.SetColumnInfo("Symbol", ReportList.ColumnType.Special, , , , New ReportList.CellStyle(FontStyle.Bold))
-            Me.ReportDataView.SetColumnInfo("Date", ReportList.ColumnType.Special, GetType(Date), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Date))
-            Me.ReportDataView.SetColumnInfo("Change Prcnt", "ChangePrcnt", ReportList.ColumnType.Special, GetType(Double), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Percent, Color.Green, Color.Red))
-            Me.ReportDataView.SetColumnInfo("Vol Change", "VolChange", ReportList.ColumnType.Special, GetType(Double), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Percent, Color.Green, Color.Red))
-            Me.ReportDataView.SetColumnInfo("Valuation", ReportList.ColumnType.Special, GetType(Double), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Percent, Color.Green, Color.Red))
-            Me.ReportDataView.SetColumnInfo("Est", "Est", ReportList.ColumnType.Special, GetType(Double), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Percent, Color.Green, Color.Red))
-            Me.ReportDataView.SetColumnInfo("Nxt Qtr", "NxtQtr", ReportList.ColumnType.Special, GetType(Double), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Percent, Color.Green, Color.Red))
-            Me.ReportDataView.SetColumnInfo("Cur Yr", "CurYr", ReportList.ColumnType.Special, GetType(Double), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Percent, Color.Green, Color.Red))
-            Me.ReportDataView.SetColumnInfo("Nxt Yr", "NxtYr", ReportList.ColumnType.Special, GetType(Double), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Percent, Color.Green, Color.Red))
-            Me.ReportDataView.SetColumnInfo("Ind Est", "IndEst", ReportList.ColumnType.Special, GetType(Double), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Percent, Color.Green, Color.Red))
-            Me.ReportDataView.SetColumnInfo("Ind Nxt Qtr", "IndNxtQtr", ReportList.ColumnType.Special, GetType(Double), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Percent, Color.Green, Color.Red))
-            Me.ReportDataView.SetColumnInfo("Ind Yr", "IndYr", ReportList.ColumnType.Special, GetType(Double), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Percent, Color.Green, Color.Red))
-            Me.ReportDataView.SetColumnInfo("Ind Nxt Yr", "IndNxtYr", ReportList.ColumnType.Special, GetType(Double), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Percent, Color.Green, Color.Red))
-            Me.ReportDataView.SetColumnInfo("Conf", ReportList.ColumnType.Special, GetType(Double), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Percent, Color.Green, Color.Red))
-            Me.ReportDataView.SetColumnInfo("Value", ReportList.ColumnType.ValueRating)
-            Me.ReportDataView.SetColumnInfo("Growth", ReportList.ColumnType.ValueRating)
-            Me.ReportDataView.SetColumnInfo("Trend", ReportList.ColumnType.ValueRating)
-            Me.ReportDataView.SetColumnInfo("Risk", ReportList.ColumnType.Risk)
-            Me.ReportDataView.SetColumnInfo("Rating", ReportList.ColumnType.ValueRating)
+            Me.ReportDataView.SetColumnInfo("Symbol", ReportList.ColumnType.Label, , , , New ReportList.CellStyle(FontStyle.Bold))
+            Me.ReportDataView.SetColumnInfo("Date", ReportList.ColumnType.Label, GetType(Date), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Date))
+            Me.ReportDataView.SetColumnInfo("Change Prcnt", "ChangePrcnt", ReportList.ColumnType.Label, GetType(Double), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Percent, Color.Green, Color.Red))
+            Me.ReportDataView.SetColumnInfo("Vol Change", "VolChange", ReportList.ColumnType.Label, GetType(Double), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Percent, Color.Green, Color.Red))
+            Me.ReportDataView.SetColumnInfo("Valuation", ReportList.ColumnType.Label, GetType(Double), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Percent, Color.Green, Color.Red))
+            Me.ReportDataView.SetColumnInfo("Est", "Est", ReportList.ColumnType.Label, GetType(Double), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Percent, Color.Green, Color.Red))
+            Me.ReportDataView.SetColumnInfo("Nxt Qtr", "NxtQtr", ReportList.ColumnType.Label, GetType(Double), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Percent, Color.Green, Color.Red))
+            Me.ReportDataView.SetColumnInfo("Cur Yr", "CurYr", ReportList.ColumnType.Label, GetType(Double), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Percent, Color.Green, Color.Red))
+            Me.ReportDataView.SetColumnInfo("Nxt Yr", "NxtYr", ReportList.ColumnType.Label, GetType(Double), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Percent, Color.Green, Color.Red))
+            Me.ReportDataView.SetColumnInfo("Ind Est", "IndEst", ReportList.ColumnType.Label, GetType(Double), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Percent, Color.Green, Color.Red))
+            Me.ReportDataView.SetColumnInfo("Ind Nxt Qtr", "IndNxtQtr", ReportList.ColumnType.Label, GetType(Double), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Percent, Color.Green, Color.Red))
+            Me.ReportDataView.SetColumnInfo("Ind Yr", "IndYr", ReportList.ColumnType.Label, GetType(Double), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Percent, Color.Green, Color.Red))
+            Me.ReportDataView.SetColumnInfo("Ind Nxt Yr", "IndNxtYr", ReportList.ColumnType.Label, GetType(Double), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Percent, Color.Green, Color.Red))
+            Me.ReportDataView.SetColumnInfo("Conf", ReportList.ColumnType.Label, GetType(Double), , , New ReportList.CellStyle(ReportList.CellStyle.CellStyleFormat.Percent, Color.Green, Color.Red))
+            Me.ReportDataView.SetColumnInfo("Value", ReportList.ColumnType.BarGraph)
+            Me.ReportDataView.SetColumnInfo("Growth", ReportList.ColumnType.BarGraph)
+            Me.ReportDataView.SetColumnInfo("Trend", ReportList.ColumnType.BarGraph)
+            Me.ReportDataView.SetColumnInfo("Risk", ReportList.ColumnType.ReverseBarGraph)
+            Me.ReportDataView.SetColumnInfo("Rating", ReportList.ColumnType.BarGraph)
             Me.ReportDataView.LoadRowsFromDataObject(oReport.Data)
         Else
             Messenger.ShowMessage("No Report Data Available", Messenger.MessageType.Exclamation)

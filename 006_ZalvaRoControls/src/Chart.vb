@@ -352,11 +352,13 @@ Partial Public Class Chart
         ' With Nothing, the items stay on the internal toolbar, which ToggleToolbar still hides
         ' below.
         If Not IsNothing(m_oToolStrip) Then
-            ' Adding an item to another ToolStrip removes it from this one, so index 0 is always
-            ' the next item left to move. A For Each over the same collection would fail as it
-            ' shrinks.
+            ' Each item is taken out of this toolbar before it joins the other one (Mono's Add
+            ' leaves it in both), so index 0 is always the next item left to move. A For Each
+            ' over the same collection would fail as it shrinks.
             While Me.ToolBar.Items.Count > 0
-                m_oToolStrip.Items.Add(Me.ToolBar.Items(0))
+                Dim oItem As ToolStripItem = Me.ToolBar.Items(0)
+                Me.ToolBar.Items.RemoveAt(0)
+                m_oToolStrip.Items.Add(oItem)
             End While
         End If
 

@@ -2080,7 +2080,7 @@ Public Class ReportList
 
         Return bResult
     End Function
-    Public Function LoadColumnsFromDataObject(ByVal dt As List(Of Dictionary(Of String, Object)), Optional ByVal arIgnoreColumns() As String = Nothing) As Boolean
+    Public Function LoadColumnsFromDataObject(ByVal dt As List(Of Dictionary(Of String, Object)), ByVal ParamArray arIgnoreColumns() As String) As Boolean
 
         Dim bResult As Boolean = False
 

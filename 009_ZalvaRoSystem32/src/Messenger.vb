@@ -102,6 +102,7 @@ Public Class Messenger
         Information = 1
         Question
         Warning
+        Exclamation = Warning
         [Error]
     End Enum
     Public Enum ButtonType
