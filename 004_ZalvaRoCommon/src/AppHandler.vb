@@ -666,7 +666,9 @@ Public Class AppHandler
 #Region "Form State"
     Public Sub HideForm()
         If Not IsNothing(m_oForm) Then
-            m_oForm.ShowInTaskbar = False
+            ' Mono recreates the window when ShowInTaskbar changes and raises the form's Load once
+            ' more, so there the form stays in the taskbar and only its opacity hides it.
+            If IsNothing(Type.GetType("Mono.Runtime")) Then m_oForm.ShowInTaskbar = False
             m_oForm.Opacity = 0
         End If
     End Sub
@@ -674,7 +676,7 @@ Public Class AppHandler
     Public Sub ShowForm()
         If Not IsNothing(m_oForm) Then
             LoadWindowState()
-            m_oForm.ShowInTaskbar = True
+            If IsNothing(Type.GetType("Mono.Runtime")) Then m_oForm.ShowInTaskbar = True
             m_oForm.Opacity = 1
         End If
     End Sub

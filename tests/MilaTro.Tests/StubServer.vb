@@ -22,7 +22,7 @@ Public Class StubServer
     Public Sub New()
         URL = System.Configuration.ConfigurationManager.AppSettings("ServerURL")
         Port = New Uri(URL).Port
-        m_oProcess = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(RootPath, "stubs", "DataServer", "bin", "Debug", "net48", "DataServer.exe") & """ " & Port) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        m_oProcess = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(RootPath, "stubs", "DataServer", "bin", "Debug", "net48", "DataServer.exe") & """ " & Port) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
         ' the stand-in says so once it listens
         m_oProcess.StandardOutput.ReadLine()
     End Sub
