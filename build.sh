@@ -10,11 +10,17 @@ out=$(mktemp)
 (cd tests/MilaTro.Tests/bin/Debug/net48 &&
   MONO_IOMAP=all xvfb-run -a mono "$runner" MilaTro.Tests.dll -noshadow -verbose "$@") 2>&1 | tee "$out"
 line=$(grep -E 'Total: [0-9]+' "$out" | tail -n 1)
+if [ -z "$line" ]; then
+  # Mono can stop while it unloads the test domain, after the last test and before the summary:
+  # then the per-test lines count, once every test has finished.
+  grep -q 'Finished: *MilaTro.Tests' "$out" || { echo "0 passed, 1 failed"; rm -f "$out"; exit 1; }
+  finished=$(grep -c '\[FINISHED\]' "$out"); fails=$(grep -c '\[FAIL\]' "$out")
+  line="Total: $finished, Errors: 0, Failed: $fails, Skipped: 0"
+fi
 rm -f "$out"
 total=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/')
 failed=$(echo "$line" | sed -E 's/.*Failed: ([0-9]+).*/\1/')
 errors=$(echo "$line" | sed -E 's/.*Errors: ([0-9]+).*/\1/')
 skipped=$(echo "$line" | sed -E 's/.*Skipped: ([0-9]+).*/\1/')
-[ -n "$line" ] || { echo "0 passed, 1 failed"; exit 1; }
 echo "$((total - failed - errors - skipped)) passed, $((failed + errors)) failed"
 [ "$((failed + errors))" -eq 0 ] && [ "$total" -gt 0 ]

@@ -12,6 +12,8 @@ Public Class UiHelper
 
     ''' <summary>the text of every message box shown</summary>
     Public ReadOnly Messages As New List(Of String)
+    ''' <summary>what went wrong in an answer to a dialog</summary>
+    Public ReadOnly Errors As New List(Of Exception)
     ''' <summary>the button a message box is answered with</summary>
     Public Property Answer As DialogResult = DialogResult.OK
     ''' <summary>what to do with any other modal form; by default it is cancelled</summary>
@@ -44,6 +46,7 @@ Public Class UiHelper
     End Function
 
     Private Sub m_oTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles m_oTimer.Tick
+        m_lSeen.RemoveAll(Function(f) Not f.Visible)
         For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToList
             If oForm.Modal AndAlso oForm.Visible AndAlso Not m_lSeen.Contains(oForm) Then
                 m_lSeen.Add(oForm)
@@ -52,10 +55,14 @@ Public Class UiHelper
                     Messages.Add(CStr(oText.GetValue(oForm)))
                     oForm.DialogResult = Answer
                 Else
-                    OnDialog.Invoke(oForm)
+                    ' A failure in the answer closes the dialog and is reported by the test.
+                    Try
+                        OnDialog.Invoke(oForm)
+                    Catch ex As Exception
+                        Errors.Add(ex)
+                        oForm.DialogResult = DialogResult.Cancel
+                    End Try
                 End If
-            ElseIf Not oForm.Visible Then
-                m_lSeen.Remove(oForm)
             End If
         Next
     End Sub
