@@ -37,7 +37,7 @@ Public Class DataHandler
     If (Not String.IsNullOrEmpty(sData)) Then
       Try
         Dim oResult As Object = Nothing
-        oResult = JsonConvert.DeserializeObject(sData)
+        oResult = JsonConvert.DeserializeObject(sData, oType)
         Return oResult
       Catch ex As Exception
         Return Nothing
@@ -70,9 +70,8 @@ Public Class DataHandler
       Dim oSB As System.Text.StringBuilder = New System.Text.StringBuilder
       Dim oWriter As StringWriter = New StringWriter(oSB)
 
-      ' write xml
-      oData.WriteXmlSchema(oWriter)
-      oData.WriteXml(oWriter)
+      ' write xml, with its schema inside the one document
+      oData.WriteXml(oWriter, XmlWriteMode.WriteSchema)
       Return oSB.ToString
     End If
     Return String.Empty
@@ -88,8 +87,7 @@ Public Class DataHandler
       Dim oReader As StringReader = New StringReader(sData)
 
       oTable = New DataTable()
-      ' Reading the schema first gives the columns their types before ReadXml fills the rows.
-      oTable.ReadXmlSchema(oReader)
+      ' The schema inside the document gives the columns their types before ReadXml fills the rows.
       oTable.ReadXml(oReader)
     End If
 

@@ -165,6 +165,11 @@ namespace ZalvaRo.Net
                     sStream.Write(bForm, 0, bForm.Length);
                     sStream.Close();
                 }
+                else
+                {
+                    // An empty post still gives its length, which Mono's client leaves out.
+                    oRequest.ContentLength = 0;
+                }
 
                 oResponse = oRequest.GetResponse();
                 sStream = oResponse.GetResponseStream();
@@ -174,6 +179,8 @@ namespace ZalvaRo.Net
                 // Stops external entities and DTDs from being fetched while the feed is parsed.
                 xmlDoc.XmlResolver = null;
                 xmlDoc.Load(sStream);
+                // Closing the response hands the connection back; unclosed ones block later requests.
+                oResponse.Close();
                 oResult = xmlDoc.SelectNodes(sNodes);
             }
             catch (Exception ex)

@@ -78,6 +78,11 @@ Partial Public Class MenuBar
 
       BuildMenu(oMenu, CType(HelpMenu.Items.Item("Code"), ToolStripMenuItem), nIndex)
     End With ' Enter Code
+    With CType(HelpMenu.Items.Item("Release"), ToolStripMenuItem)
+      AddHandler .Click, AddressOf _OnHelpRelease
+
+      BuildMenu(oMenu, CType(HelpMenu.Items.Item("Release"), ToolStripMenuItem), nIndex)
+    End With ' Release Info
 
     BuildMenu(oMenu, New ToolStripSeparator(), nIndex)
     bAdded = False

@@ -88,6 +88,8 @@ Partial Public Class RichTextBoxCtrl
 
     Private m_bCaretVisible As Boolean = True
     Private m_bDisabled As Boolean = False
+    ' Mono has no user32: its text boxes keep their own caret and margins, which stay as they are.
+    Private Shared ReadOnly m_bHasUser32 As Boolean = Environment.OSVersion.Platform <> PlatformID.Unix
 
     Public Sub New()
         MyBase.New()
@@ -95,11 +97,11 @@ Partial Public Class RichTextBoxCtrl
     End Sub
 
     Public Sub ShowCaret()
-        ShowCaret(Handle)
+        If m_bHasUser32 Then ShowCaret(Handle)
     End Sub
 
     Public Sub HideCaret()
-        HideCaret(Handle)
+        If m_bHasUser32 Then HideCaret(Handle)
     End Sub
 
     ''' <summary>
@@ -112,7 +114,7 @@ Partial Public Class RichTextBoxCtrl
         Dim p As Rectangle
         p = New Rectangle(nLeft, nTop, ClientSize.Width - nRight, ClientSize.Height - nBottom)
         ' Excludes the scrollbars from the client area.
-        SendMessageRect(Handle, EM_SETRECT, 0, New RECT(p))
+        If m_bHasUser32 Then SendMessageRect(Handle, EM_SETRECT, 0, New RECT(p))
     End Sub
 
     Public Sub Print()
@@ -230,7 +232,7 @@ Partial Public Class RichTextBoxCtrl
             If m_bCaretVisible = False Then
                 ' Base processing can show the caret again, so it is hidden after every message.
                 MyBase.WndProc(m)
-                HideCaret(Handle)
+                HideCaret()
             Else
                 MyBase.WndProc(m)
             End If

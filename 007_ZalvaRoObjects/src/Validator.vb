@@ -157,7 +157,7 @@ Public Class Validator
         'Set up the regex 
         Dim oRegex As System.Text.RegularExpressions.Regex = _
         New System.Text.RegularExpressions.Regex( _
-        "^([a-zA-Z0-9_.-])+@(([a-zA-Z0-9-])+.)+([a-zA-Z0-9]{2,4})+$")
+        "^([a-zA-Z0-9_.-])+@(([a-zA-Z0-9-])+\.)+([a-zA-Z0-9]{2,4})+$")
 
         ' sValue must not be Nothing, because Regex.IsMatch throws on it and nothing here catches
         ' that.

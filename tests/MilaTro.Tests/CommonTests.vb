@@ -80,11 +80,17 @@ Public Class CommonTests
         Assert.Equal("", oApp.GetAccessKey())
     End Sub
 
-    <Fact>
-    Public Sub HelpAndToolsMenus_ReachAppHandler()
+    ''' <summary>puts the stand-ins of stubs/bin on the PATH, noting what they are asked in a new log</summary>
+    Private Shared Function UseOpenerLog() As String
         Dim sLog As String = Path.GetTempFileName
         Environment.SetEnvironmentVariable("OPENER_LOG", sLog)
         Environment.SetEnvironmentVariable("PATH", Path.Combine(StubServer.RootPath, "stubs", "bin") & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Return sLog
+    End Function
+
+    <Fact>
+    Public Sub HelpAndToolsMenus_ReachAppHandler()
+        Dim sLog As String = UseOpenerLog()
         Dim oApp As New AppHandler(New Form, "MilaTro")
         Dim oHelp As New ToolStripMenuItem("Help")
         Dim oTools As New ToolStripMenuItem("Tools")
@@ -106,6 +112,58 @@ Public Class CommonTests
         ' Tools > Calculator starts "Calc".
         oTools.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text.Contains("Calculator")).PerformClick()
         Assert.True(UiHelper.Pump(Function() File.ReadAllText(sLog).Contains("calculator:")))
+    End Sub
+
+    <Fact>
+    Public Sub HelpRelease_ShowsTheReleaseNotesInARichLabel()
+        Dim oApp As New AppHandler(New Form, "MilaTro")
+        Dim oHelp As New ToolStripMenuItem("Help")
+        oApp.BuildHelpMenu(oHelp)
+        Dim lErrors As New List(Of Exception)
+        Dim oOnError As Threading.ThreadExceptionEventHandler = Sub(s, e) lErrors.Add(e.Exception)
+        AddHandler Application.ThreadException, oOnError
+        Dim sText As String = Nothing
+        Dim bReadOnly As Boolean = False
+        Try
+            Using oUi As New UiHelper With {.OnDialog = Sub(f)
+                                                            Dim oInfo As RichLabelCtrl = CType(f.Controls.Find("txtInfo", True)(0), RichLabelCtrl)
+                                                            sText = oInfo.Text
+                                                            bReadOnly = oInfo.ReadOnly
+                                                            f.DialogResult = DialogResult.OK
+                                                        End Sub}
+                oHelp.DropDownItems("Release").PerformClick()
+            End Using
+        Finally
+            RemoveHandler Application.ThreadException, oOnError
+        End Try
+        ' The RTF shows as its text, which can't be edited; its margins and caret fail nothing.
+        Assert.StartsWith("Version: 1.0.0" & vbLf & "Build: 0" & vbLf & "Release Date: ", sText)
+        Assert.Contains("Program Updates:", sText)
+        Assert.True(bReadOnly)
+        Assert.Empty(lErrors)
+    End Sub
+
+    <Fact>
+    Public Sub ToolBar_ButtonsGoWhereAsked_AndReachAppHandler()
+        Dim sLog As String = UseOpenerLog()
+        Dim oText As Func(Of ToolStrip, String()) = Function(s) s.Items.Cast(Of ToolStripItem).Select(Function(i) If(TypeOf i Is ToolStripSeparator, "|", i.Text)).ToArray
+        ' Inserted among the host's tools, they are set apart after them.
+        Dim oStrip As New ToolStrip
+        oStrip.Items.Add("Analyze")
+        oStrip.Items.Add("Screen")
+        Dim oApp As New AppHandler(New Form, "MilaTro")
+        oApp.BuildToolBar(oStrip, 1)
+        Assert.Equal({"Analyze", "Calculator", "|", "Help", "|", "Screen"}, oText(oStrip))
+        ' Added at the end, they are set apart before them.
+        Dim oEnd As New ToolStrip
+        oEnd.Items.Add("Analyze")
+        Call New AppHandler(New Form, "MilaTro").BuildToolBar(oEnd)
+        Assert.Equal({"Analyze", "|", "Calculator", "|", "Help"}, oText(oEnd))
+
+        oStrip.Items(1).PerformClick()
+        Assert.True(UiHelper.Pump(Function() File.ReadAllText(sLog).Contains("calculator:")))
+        ' Help opens the help file, which Mono doesn't show.
+        oStrip.Items(3).PerformClick()
     End Sub
 
     <Fact>

@@ -2,7 +2,8 @@ Imports System.IO
 Imports ZalvaRo.Data
 
 ''' <summary>
-''' 006: the chart and its saved layout, the lookup dialog, the options dialog and ThreadHandler.
+''' 006: the chart and its saved layout, the lookup dialog, the options dialog, ThreadHandler, and
+''' the picks dialog and its cards.
 ''' </summary>
 Public Class ControlsTests
 
@@ -197,6 +198,71 @@ Public Class ControlsTests
         Assert.Equal("Working...", UiHelper.GetMember(Of Label)(oStatus(), "lblStatus").Text)
         oSeen.Set()
         Assert.True(UiHelper.Pump(Function() bDone AndAlso IsNothing(oStatus())))
+    End Sub
+
+    Private Function GetPick(ByVal sSymbol As String, ByVal oTrade As StockData.TradeType) As StockData.DataGroup
+        Dim oGroup As New StockData.DataGroup
+        oGroup.ProfileData.Symbol = sSymbol
+        oGroup.ProfileData.Name = sSymbol & " Inc."
+        oGroup.ProfileData.TypeName = "Stock"
+        oGroup.ProfileData.Price = 40
+        oGroup.ProfileData.ProjReturn = 0.125
+        oGroup.ProfileData.ProjProfit = 250
+        oGroup.ProfileData.OverallRating = 72
+        oGroup.ProfileData.RiskRating = 20
+        oGroup.ProfileData.ShortRiskRating = 80
+        oGroup.ProfileData.PickTradeType = oTrade
+        oGroup.ProfileData.TradeType = oTrade.ToString
+        Return oGroup
+    End Function
+
+    <Fact>
+    Public Sub InvestmentDialog_ShowsACardForEachPick_AndAnalyzesTheOneClicked()
+        Using oDlg As New InvestmentDialog
+            oDlg.Data = New List(Of StockData.DataGroup) From {GetPick("ACME", StockData.TradeType.Long), GetPick("BRVO", StockData.TradeType.Short)}
+            Dim lAnalyzed As New List(Of String)
+            AddHandler oDlg.Analyze, Sub(o) lAnalyzed.Add(o.ProfileData.Symbol)
+            oDlg.Show()
+            ' Shown again, the cards are not doubled.
+            oDlg.Initialize()
+            oDlg.Initialize()
+            Dim oCards As Control.ControlCollection = UiHelper.GetMember(Of FlowLayoutPanel)(oDlg, "Layout").Controls
+            Assert.Equal(2, oCards.Count)
+            Assert.StartsWith("Stock Picks For ", UiHelper.GetMember(Of Label)(oDlg, "lblHeader").Text)
+
+            Dim oCard As InvestmentDetail = CType(oCards(1), InvestmentDetail)
+            Assert.Equal("BRVO", UiHelper.GetMember(Of LinkLabel)(oCard, "lnkSymbol").Text)
+            Assert.Equal("B", UiHelper.GetMember(Of Label)(oCard, "lblRating").Text)
+            Assert.Equal("12.50%", UiHelper.GetMember(Of Label)(oCard, "lblProjGrowth").Text)
+            ' A short sale shows its short-selling risk.
+            Assert.Equal("High", UiHelper.GetMember(Of Label)(oCard, "lblRisk").Text)
+            Assert.Equal("Very Low", UiHelper.GetMember(Of Label)(oCards(0), "lblRisk").Text)
+
+            UiHelper.GetMember(Of Button)(oCard, "btnAnalyze").PerformClick()
+            Assert.Equal({"BRVO"}, lAnalyzed.ToArray)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InvestmentDetailEx_ShowsTheTrade_AndItsSymbolLinkAnalyzes()
+        Using oForm As New Form
+            Dim oCard As New InvestmentDetailEx
+            oForm.Controls.Add(oCard)
+            Dim lAnalyzed As New List(Of String)
+            AddHandler oCard.Analyze, Sub(o) lAnalyzed.Add(o.ProfileData.Symbol)
+            oForm.Show()
+            oCard.Data = GetPick("ACME", StockData.TradeType.Short)
+            Assert.Equal("Short", UiHelper.GetMember(Of Label)(oCard, "lblTradeType").Text)
+            Assert.Equal(Color.Red, UiHelper.GetMember(Of Label)(oCard, "lblTradeType").ForeColor)
+            ' The short-selling risk of 80, high: red.
+            Assert.Equal("High", UiHelper.GetMember(Of Label)(oCard, "lblRisk").Text)
+            Assert.Equal(Color.Red, UiHelper.GetMember(Of Label)(oCard, "lblRisk").ForeColor)
+            Assert.Equal("$250.00", UiHelper.GetMember(Of Label)(oCard, "lblProjProfit").Text)
+
+            Dim oLink As LinkLabel = UiHelper.GetMember(Of LinkLabel)(oCard, "lnkSymbol")
+            GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oLink, {New LinkLabelLinkClickedEventArgs(oLink.Links(0))})
+            Assert.Equal({"ACME"}, lAnalyzed.ToArray)
+        End Using
     End Sub
 
 End Class

@@ -2,7 +2,8 @@ Imports System.IO
 Imports ZalvaRo.Data
 
 ''' <summary>
-''' 001: Database files through DataTableEx, and DataTableEx's own rules.
+''' 001: Database files through DataTableEx, DataTableEx's own rules, DataHandler's conversions and
+''' the statements that SQLHandler builds.
 ''' </summary>
 Public Class DataTests
 
@@ -87,6 +88,64 @@ Public Class DataTests
         oTable.ClearRows()
         Assert.Equal(0, oTable.Rows.Count)
         Assert.Equal(4, oTable.Columns.Count)
+    End Sub
+
+    ''' <summary>a pick as a caller hands it to DataHandler (public, for the XML serializer)</summary>
+    Public Class Pick
+        Public Property Symbol As String
+        Public Property Price As Double
+    End Class
+
+    <Fact>
+    Public Sub DataHandler_ObjectsAndTables_ToAndFromJsonAndXML()
+        Dim oPick As New Pick With {.Symbol = "ACME", .Price = 12.5}
+        Dim oFromJson As Pick = CType(DataHandler.FromJson(DataHandler.ToJson(oPick), GetType(Pick)), Pick)
+        Assert.Equal("ACME", oFromJson.Symbol)
+        Assert.Equal(12.5, oFromJson.Price)
+        Dim oFromXML As Pick = CType(DataHandler.FromXML(DataHandler.ToXML(oPick), GetType(Pick)), Pick)
+        Assert.Equal("ACME", oFromXML.Symbol)
+        Assert.Equal(12.5, oFromXML.Price)
+        ' Nothing gives empty text; text that doesn't parse gives Nothing.
+        Assert.Equal("", DataHandler.ToJson(Nothing))
+        Assert.Null(DataHandler.FromJson("{""Symbol"":", GetType(Pick)))
+        Assert.Null(DataHandler.FromXML("<Other>", GetType(Pick)))
+
+        Dim oTable As New DataTable("Investments")
+        oTable.Columns.Add("Symbol", GetType(String))
+        oTable.Columns.Add("Shares", GetType(Integer))
+        oTable.Rows.Add("ACME", 100)
+        oTable.Rows.Add("BRVO", DBNull.Value)
+        ' Through XML the columns keep their types.
+        Dim oLoaded As DataTable = DataHandler.GetDataTableFromXML(DataHandler.DataTableToXML(oTable))
+        Assert.Equal(GetType(Integer), oLoaded.Columns("Shares").DataType)
+        Assert.Equal(100, oLoaded.Rows(0)("Shares"))
+        Assert.Equal(2, oLoaded.Rows.Count)
+        ' Rows become dictionaries by column name; a null field stays DBNull.
+        Assert.Equal("[{""Symbol"":""ACME"",""Shares"":100},{""Symbol"":""BRVO"",""Shares"":null}]", DataHandler.DataTableToJson(oTable))
+        Assert.Equal(DBNull.Value, DataHandler.DataRowToObject(oTable.Rows(1))("Shares"))
+        Dim lRows As List(Of Dictionary(Of String, Object)) = DataHandler.DataRowsToObject(oTable.Select("Shares > 50"))
+        Assert.Equal("ACME", lRows.Single()("Symbol"))
+        Assert.Null(DataHandler.DataTableToObject(Nothing))
+    End Sub
+
+    <Fact>
+    Public Sub SQLHandler_QuotesTextAndBuildsWhereAndUpdateStatements()
+        Dim oSQL As New SQLHandler
+        Assert.Equal("'O''Neill'", oSQL.SQLQuote("O'Neill"))
+        ' Text is quoted and numbers are not; a second condition is joined with AND.
+        Dim sWhere As String = oSQL.SQLWhere("Name", "O'Neill", "")
+        Assert.Equal("[Name]='O''Neill'", sWhere)
+        Assert.Equal("[Name]='O''Neill'AND [Type]<>1", oSQL.SQLWhere("Type", "1", sWhere, "<>"))
+        Assert.Equal("[Price]>[Cost]", oSQL.SQLWhere("Price", "[Cost]", "", ">", bConvert:=False))
+
+        Dim nv As New Specialized.NameValueCollection From {{"@Name", "O'Neill"}, {"Shares", "100"}, {"Note", "null"}}
+        Assert.Equal("UPDATE [Investments] SET [Name]='O''Neill',[Shares]=100 WHERE [ID]=4;", oSQL.GetUpdateStatement("Investments", "[ID]=4", nv))
+        ' No where clause, or nothing but NULLs to set: no statement.
+        Assert.Equal("", oSQL.GetUpdateStatement("Investments", "", nv))
+        Assert.Equal("", oSQL.GetUpdateStatement("Investments", "[ID]=4", New Specialized.NameValueCollection From {{"Note", "NULL"}}))
+
+        Assert.Equal("n/a", oSQL.IsDBNull(DBNull.Value, "n/a"))
+        Assert.Equal("5", oSQL.IsDBNull(5, "n/a"))
     End Sub
 
 End Class

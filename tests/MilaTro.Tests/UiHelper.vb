@@ -12,6 +12,8 @@ Public Class UiHelper
 
     ''' <summary>the text of every message box shown</summary>
     Public ReadOnly Messages As New List(Of String)
+    ''' <summary>the title and the buttons of each, as "title: buttons"</summary>
+    Public ReadOnly Titles As New List(Of String)
     ''' <summary>what went wrong in an answer to a dialog</summary>
     Public ReadOnly Errors As New List(Of Exception)
     ''' <summary>the button a message box is answered with</summary>
@@ -53,6 +55,7 @@ Public Class UiHelper
                 Dim oText As FieldInfo = oForm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                 If Not IsNothing(oText) Then
                     Messages.Add(CStr(oText.GetValue(oForm)))
+                    Titles.Add(oForm.Text & ": " & oForm.GetType.GetField("msgbox_buttons", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oForm).ToString)
                     oForm.DialogResult = Answer
                 Else
                     ' A failure in the answer closes the dialog and is reported by the test.
