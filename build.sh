@@ -7,8 +7,10 @@ dotnet build MilaTro.slnx -nologo -v:q || exit 1
 packages=$(dotnet nuget locals global-packages --list | sed 's/^[^:]*: *//')
 runner="$packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
 out=$(mktemp)
-(cd tests/MilaTro.Tests/bin/Debug/net48 &&
-  MONO_IOMAP=all xvfb-run -a mono "$runner" MilaTro.Tests.dll -noshadow -verbose "$@") 2>&1 | tee "$out"
+# The runner runs from the tests' folder, which is then the program's own folder (Application.ExecutablePath):
+# the files that MilaTro ships, such as MilaTro/License.rtf, are found there.
+(cd tests/MilaTro.Tests/bin/Debug/net48 && cp -n "$(dirname "$runner")"/xunit.* . &&
+  MONO_IOMAP=all xvfb-run -a mono xunit.console.exe MilaTro.Tests.dll -noshadow -verbose "$@") 2>&1 | tee "$out"
 line=$(grep -E 'Total: [0-9]+' "$out" | tail -n 1)
 if [ -z "$line" ]; then
   # Mono can stop while it unloads the test domain, after the last test and before the summary:

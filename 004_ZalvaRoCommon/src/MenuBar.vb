@@ -215,6 +215,10 @@ Partial Public Class MenuBar
   End Sub ' BuildToolsMenu
 
   Private Sub BuildMenu(ByRef oMenu As ToolStripMenuItem, ByVal oMenuItem As ToolStripItem, ByRef nIndex As Integer)
+    ' The item is taken out of its own strip first: Mono's Add leaves it there too, laid out as
+    ' that strip lays it out.
+    If Not (IsNothing(oMenuItem.Owner)) Then oMenuItem.Owner.Items.Remove(oMenuItem)
+
     ' Appends when the drop-down is empty or nIndex is -1 or lower, and nIndex is then left
     ' unchanged.
     If ((oMenu.DropDownItems.Count <= 0) Or (nIndex <= -1)) Then

@@ -115,6 +115,13 @@ Public Class AutoCompleteTextBoxTS
 #End Region
 
 #Region "Operators"
+    Public Overrides Function GetPreferredSize(ByVal constrainingSize As Size) As Size
+        ' Mono sizes a tool strip text box by its text (0 wide while empty), so the set width is
+        ' kept as its least.
+        Dim oSize As Size = MyBase.GetPreferredSize(constrainingSize)
+        Return New Size(Math.Max(oSize.Width, Me.Width), oSize.Height)
+    End Function
+
     Public Sub ShowDropDown(Optional ByVal bFocus As Boolean = False)
         If m_bAutoComplete AndAlso Not String.IsNullOrEmpty(Me.Text) AndAlso Not IsNothing(m_oList.Parent) Then
             m_oList.Redraw()

@@ -325,8 +325,10 @@ Dim bExists As Boolean
 
     Loop While bExists
 
-    ' Focus goes back to the chart after the selectors are removed.
-    Focus()
+    ' Focus goes back to the chart after selectors were removed. The chart's paint calls this
+    ' too, so a call that removes none leaves focus where it is: under Mono the chart is painted
+    ' again when the symbol box's list shows over it, and typed keys would go to the chart.
+    If nIndex > 1 Then Focus()
 
 End Sub
 
@@ -345,9 +347,9 @@ Dim bExists As Boolean
 
     If bExists Then
         Controls.Remove(oSel)
+        ' As in ClearVerticalSelectors, focus goes back to the chart only after a removal.
+        Focus()
     End If
-
-    Focus()
 
 End Sub
 

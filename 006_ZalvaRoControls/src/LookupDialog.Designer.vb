@@ -64,6 +64,8 @@ Partial Class LookupDialog
         '
         Me.txtSearch.Name = "txtSearch"
         Me.txtSearch.Size = New System.Drawing.Size(100, 25)
+        ' Mono sizes a tool strip text box by its text (0 wide while empty): the hosted box keeps this width.
+        Me.txtSearch.TextBox.MinimumSize = New System.Drawing.Size(Me.txtSearch.Width, 0)
         '
         'btnSearch
         '

@@ -324,7 +324,8 @@ Public Class FileHandler
         ' Returns the directory of the executing program.
         Dim sCurrentDir As String = System.Windows.Forms.Application.ExecutablePath()
         If (String.IsNullOrEmpty(sCurrentDir) = False) Then
-            Dim iPos = sCurrentDir.LastIndexOf("\")
+            ' The path's own separator: "\" on Windows, "/" under Mono.
+            Dim iPos = sCurrentDir.LastIndexOf(Path.DirectorySeparatorChar)
             If (iPos > 0) Then
                 sCurrentDir = sCurrentDir.Substring(0, iPos)
             End If

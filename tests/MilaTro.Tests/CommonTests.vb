@@ -99,6 +99,29 @@ Public Class CommonTests
         Assert.NotNull(oHelp.DropDownItems("Contents"))
         Assert.Equal("About MilaTro", oHelp.DropDownItems("About").Text)
 
+        ' Open, the Help menu lays its items out one under the other.
+        Dim oBar As New MenuStrip
+        oBar.Items.Add(oHelp)
+        Dim oForm As New Form
+        oForm.Controls.Add(oBar)
+        oForm.Show()
+        oHelp.ShowDropDown()
+        Application.DoEvents()
+        Dim lTops As List(Of Integer) = oHelp.DropDownItems.Cast(Of ToolStripItem).Select(Function(i) i.Bounds.Top).ToList
+        Assert.Equal(lTops.Distinct.OrderBy(Function(n) n).ToList, lTops)
+        oHelp.HideDropDown()
+
+        ' Help > License shows the licence that ships in the program's folder.
+        Dim sLicense As String = Nothing
+        Using oUi As New UiHelper With {.OnDialog = Sub(f)
+                                                        sLicense = f.Controls.Find("txtLicense", True)(0).Text
+                                                        f.DialogResult = DialogResult.OK
+                                                    End Sub}
+            oHelp.DropDownItems("License").PerformClick()
+        End Using
+        Assert.StartsWith("MilaTro License Agreement", sLicense)
+        oForm.Dispose()
+
         ' Help > On The Web > Home opens the service's redirect page for Home.
         Dim oWeb As ToolStripMenuItem = CType(oHelp.DropDownItems("OnTheWeb"), ToolStripMenuItem)
         oWeb.DropDownItems("Home").PerformClick()

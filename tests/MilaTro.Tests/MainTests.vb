@@ -59,7 +59,17 @@ Public Class MainTests
             ' The market-risk panel fills at start.
             Assert.True(UiHelper.Pump(Function() GetControl(Of MartketAnalysis)(oMain, "MarketAnalysisView").Overall = 62), "Function() GetControl(Of MartketAnalysis)(oMain, 'MarketAnalysisView').Overall = 62")
 
-            GetControl(Of AutoCompleteTextBoxTS)(oMain, "txtSymbol").Text = "ACME"
+            ' Typing in the box of the empty window: its list shows over the chart, and the box keeps
+            ' the keys.
+            Dim txtSymbol As AutoCompleteTextBoxTS = GetControl(Of AutoCompleteTextBoxTS)(oMain, "txtSymbol")
+            txtSymbol.Focus()
+            txtSymbol.Text = "AC"
+            GetType(AutoCompleteTextBoxTS).GetMethod("Search", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(txtSymbol, {False})
+            Assert.True(txtSymbol.IsDroppedDown)
+            UiHelper.Pump(Function() False, 1)
+            Assert.True(txtSymbol.Focused)
+
+            txtSymbol.Text = "ACME"
             oMain.Analyze()
             Assert.True(UiHelper.Pump(Function() oMain.Text.EndsWith("(ACME)")), "Function() oMain.Text.EndsWith('(ACME)')")
             Assert.Equal("MilaTro - Acme Industries (ACME)", oMain.Text)
@@ -96,8 +106,11 @@ Public Class MainTests
             Dim oMain As Main = StartMain(oUi, sSymbol:="BRVO")
             Assert.True(UiHelper.Pump(Function() oMain.Text.EndsWith("(BRVO)")), "Function() oMain.Text.EndsWith('(BRVO)')")
 
-            ' Typed, then Enter.
+            ' Typed, then Enter; empty, the box keeps its width.
             Dim txtSymbol As AutoCompleteTextBoxTS = GetControl(Of AutoCompleteTextBoxTS)(oMain, "txtSymbol")
+            txtSymbol.Text = ""
+            txtSymbol.Owner.PerformLayout()
+            Assert.Equal(100, txtSymbol.Width)
             txtSymbol.Text = "CLRA"
             Handle(oMain, "txtSymbol_KeyDown", txtSymbol, New KeyEventArgs(Keys.Enter))
             Assert.True(UiHelper.Pump(Function() oMain.Text.EndsWith("(CLRA)")), "Function() oMain.Text.EndsWith('(CLRA)')")
@@ -118,9 +131,11 @@ Public Class MainTests
     Public Sub Lookup_ReturnsASymbolAndAnalyzesIt()
         Using oUi As New UiHelper
             Dim oMain As Main = StartMain(oUi)
+            Dim nWidth As Integer = 0
             oUi.OnDialog = Sub(f)
                                Dim oList As ReportList = UiHelper.GetMember(Of ReportList)(f, "List")
                                UiHelper.Pump(Function() f.Opacity = 1)
+                               nWidth = UiHelper.GetMember(Of ToolStripTextBox)(f, "txtSearch").Width
                                UiHelper.GetMember(Of ToolStripTextBox)(f, "txtSearch").Text = "Bravo"
                                UiHelper.GetMember(Of ToolStripButton)(f, "btnSearch").PerformClick()
                                UiHelper.Pump(Function() oList.Rows.Count = 1)
@@ -129,6 +144,8 @@ Public Class MainTests
                            End Sub
             GetControl(Of ToolStripMenuItem)(oMain, "mLookup").PerformClick()
             Assert.True(UiHelper.Pump(Function() oMain.Text.EndsWith("(BRVO)")), "Function() oMain.Text.EndsWith('(BRVO)')")
+            ' The keyword box, empty, kept its width.
+            Assert.Equal(100, nWidth)
             StopMain(oMain)
         End Using
     End Sub
