@@ -46,7 +46,12 @@ Partial Public Class Chart
                         oLabelBuilder.AddDataList(oSeries.Data)
                     Next
                 End If
-                oLabelBuilder.DataCount = nPeriod
+                ' The builder holds every series one after another, each of grouped points: the
+                ' labels span the points of the longest series.
+                oLabelBuilder.DataCount = 0
+                For Each oSeries As ChartSeries In oChartSeries
+                    oLabelBuilder.DataCount = Math.Max(oLabelBuilder.DataCount, oSeries.Data.Count)
+                Next
                 Dim oSizingRect As RectangleF = Nothing
                 oSizingRect.X = oRect.Left
                 oSizingRect.Y = oRect.Bottom

@@ -111,6 +111,31 @@ Public Class ReportList
         End Property
     End Class
 
+    ''' <summary>
+    ''' A combo cell that shows the DisplayMember of its DataSource table's row for its value, and
+    ''' takes a chosen name back as that row's ValueMember. Mono's own combo cell shows the value
+    ''' as it is, and can't parse a name.
+    ''' </summary>
+    Public Class DataGridViewListComboBoxCell
+        Inherits System.Windows.Forms.DataGridViewComboBoxCell
+        Protected Overrides Function GetFormattedValue(ByVal value As Object, ByVal rowIndex As Integer, ByRef cellStyle As DataGridViewCellStyle, ByVal valueTypeConverter As System.ComponentModel.TypeConverter, ByVal formattedValueTypeConverter As System.ComponentModel.TypeConverter, ByVal context As DataGridViewDataErrorContexts) As Object
+            Dim oRow As DataRow = FindRow(ValueMember, value)
+            If IsNothing(oRow) Then Return MyBase.GetFormattedValue(value, rowIndex, cellStyle, valueTypeConverter, formattedValueTypeConverter, context)
+            Return oRow.Item(DisplayMember)
+        End Function
+        Public Overrides Function ParseFormattedValue(ByVal formattedValue As Object, ByVal cellStyle As DataGridViewCellStyle, ByVal formattedValueTypeConverter As System.ComponentModel.TypeConverter, ByVal valueTypeConverter As System.ComponentModel.TypeConverter) As Object
+            Dim oRow As DataRow = FindRow(DisplayMember, formattedValue)
+            If IsNothing(oRow) Then Return MyBase.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter)
+            Return oRow.Item(ValueMember)
+        End Function
+        Private Function FindRow(ByVal sColumn As String, ByVal oValue As Object) As DataRow
+            For Each oRow As DataRow In CType(DataSource, DataTable).Rows
+                If oRow.Item(sColumn).Equals(oValue) Then Return oRow
+            Next
+            Return Nothing
+        End Function
+    End Class
+
     Public Class DataGridViewDateTimePickerColumn
         Inherits System.Windows.Forms.DataGridViewColumn
         Public Sub New()
@@ -1153,6 +1178,9 @@ Public Class ReportList
 
     Public Sub Initialize()
         Me.ResetColumnWidths()
+        ' A binding context of the list's own: under Mono the first combo edit would otherwise have
+        ' the form create one, and the grid, rebinding to it, would drop that edit.
+        Me.BindingContext = New BindingContext
     End Sub
 
     Public Sub Clear()
@@ -2366,7 +2394,7 @@ Public Class ReportList
                 ' COMBO BOX
             ElseIf MyBase.Columns(nColumnIndex).GetType.IsAssignableFrom(GetType(DataGridViewComboBoxColumn)) Then
                 If oValue.GetType.IsAssignableFrom(GetType(ComboBoxItem)) Then
-                    Dim Cell As New DataGridViewComboBoxCell
+                    Dim Cell As New DataGridViewListComboBoxCell
                     Dim Item As ComboBoxItem = CType(oValue, ComboBoxItem)
                     Dim Table As New DataTable
                     Table.Columns.Add("Name", GetType(String))
@@ -2735,6 +2763,9 @@ Public Class ReportList
                 RemoveHandler ctlCombo.Enter, AddressOf Me.ComboboxBGColorFix
                 AddHandler ctlCombo.Enter, AddressOf Me.ComboboxBGColorFix
                 RemoveHandler ctlCombo.SelectedIndexChanged, AddressOf Me.ComboBox_SelectedIndexChanged
+                ' Mono's editor opens on its first entry: the cell's own is selected before a pick
+                ' is reported.
+                ctlCombo.SelectedValue = MyBase.CurrentCell.Value
                 AddHandler ctlCombo.SelectedIndexChanged, AddressOf Me.ComboBox_SelectedIndexChanged
             End If
         End If

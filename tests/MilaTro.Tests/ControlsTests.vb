@@ -88,10 +88,50 @@ Public Class ControlsTests
             AddDefaultPanes(oChart)
             oForm.Show()
             Application.DoEvents()
-            ' The indicators dialog writes its file when it is confirmed.
-            Using oUi As New UiHelper With {.OnDialog = Sub(f) CType(f.Controls.Find("btnOK", True)(0), Button).PerformClick()}
+            ' In the indicators dialog, a new row of chart 1 is picked in its cells as a thick moving
+            ' average of ten bars; confirmed, the dialog writes its file.
+            Dim oCall As Action(Of Object, String, EventArgs) = Sub(o, sMethod, e) GetType(DataGridView).GetMethod(sMethod, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(o, {e})
+            ' a click on a cell of the list, which opens its editor
+            Dim oOpen As Func(Of ReportList, Integer, Integer, ComboBox) = Function(oList, nColumn, nRow)
+                                                                               oCall(oList, "OnCellMouseClick", New DataGridViewCellMouseEventArgs(nColumn, nRow, 1, 1, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)))
+                                                                               Return CType(oList.EditingControl, ComboBox)
+                                                                           End Function
+            Dim oErrors As New List(Of Exception)
+            Dim sOpened As String = Nothing
+            Dim oPick As Action(Of Form) =
+                Sub(f)
+                    Dim oList As ReportList = CType(f.Controls.Find("ReportList", True)(0), ReportList)
+                    ' Opened, an editor shows its cell's own entry.
+                    Dim oCombo As ComboBox = oOpen(oList, 1, 0)
+                    sOpened = oCombo.Text
+                    oCombo.DroppedDown = False
+                    oList.EndEdit()
+
+                    CType(f.Controls.Find("btnAdd", True)(0), Button).PerformClick()
+                    For Each oCell As KeyValuePair(Of Integer, String) In {New KeyValuePair(Of Integer, String)(0, "Moving Average"), New KeyValuePair(Of Integer, String)(4, "Thick")}
+                        oCombo = oOpen(oList, oCell.Key, 1)
+                        oCombo.SelectedIndex = oCombo.FindStringExact(oCell.Value)
+                        oCombo.DroppedDown = False
+                        oList.EndEdit()
+                    Next
+                    ' The parameters dialog, opened from the answer to this one, gets its own answer.
+                    Using oParameters As New UiHelper With {.OnDialog = Sub(p)
+                                                                            If Not TypeOf p Is ParameterDialog Then Return
+                                                                            Dim oGrid As OptionList = UiHelper.GetMember(Of OptionList)(p, "Grid")
+                                                                            oGrid.Rows(oGrid.Rows.Count - 1).Cells(3).Value = 10
+                                                                            CType(p.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                                                        End Sub}
+                        oCall(oList, "OnCellContentClick", New DataGridViewCellEventArgs(5, 1))
+                        oErrors.AddRange(oParameters.Errors)
+                    End Using
+                    CType(f.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                End Sub
+            Using oUi As New UiHelper With {.OnDialog = oPick}
                 oChart.ShowIndicators()
+                oErrors.AddRange(oUi.Errors)
             End Using
+            Assert.Empty(oErrors)
+            Assert.Equal("Candlestick", sOpened)
             Assert.True(oChart.SaveLayout())
         End Using
 
@@ -102,6 +142,45 @@ Public Class ControlsTests
             Assert.Equal(Chart.Indicator.IndicatorType.Projection, GetCharts(oLoaded)(1).Series(1).IndicatorType)
             Assert.Equal(Chart.Indicator.IndicatorType.MACD, GetCharts(oLoaded)(2).Series(1).IndicatorType)
             Assert.Equal(60.0, GetCharts(oLoaded)(1).Ratio)
+            Dim oAverage As Chart.ChartSeries = GetCharts(oLoaded)(0).Series(1)
+            Assert.Equal(Chart.Indicator.IndicatorType.MovingAverage, oAverage.IndicatorType)
+            Assert.Equal(5, oAverage.Width)
+            ' Drawn over ten bars: the newest ten closes average 125.5.
+            oForm.Show()
+            oLoaded.SetData(GetSeries())
+            Assert.True(UiHelper.Pump(Function() oAverage.Data.Count = 30))
+            Assert.Equal(125.5, oAverage.Data.Last.YValue)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Chart_XLabelsOfATwoSeriesPaneWithWeeklyBars_NameEachMonthOnce()
+        Dim oChart As Chart = Nothing
+        Using oForm As Form = GetChartForm(Path.Combine(Path.GetTempPath, Path.GetRandomFileName), oChart)
+            Dim oView As New Chart.ChartView("", 100)
+            oView.AddSeries(New Chart.ChartSeries With {.IndicatorType = Chart.Indicator.IndicatorType.Price})
+            oView.AddSeries(New Chart.ChartSeries With {.IndicatorType = Chart.Indicator.IndicatorType.MovingAverage})
+            oChart.AddChart(oView)
+            oView.ShowXAxisLabels = True
+            oForm.Show()
+            Application.DoEvents()
+            ' 9 Months in weekly bars, over 200 days of bars from the end of March to October.
+            Dim cbbPeriod As ToolStripComboBox = UiHelper.GetMember(Of ToolStripComboBox)(oChart, "cbbPeriod")
+            cbbPeriod.SelectedIndex = cbbPeriod.FindStringExact("9 Months")
+            Dim cbbSpan As ToolStripComboBox = UiHelper.GetMember(Of ToolStripComboBox)(oChart, "cbbSpan")
+            cbbSpan.SelectedIndex = cbbSpan.FindStringExact("1 Week")
+            Dim oStockData As New StockData
+            For k As Integer = 0 To 199
+                oStockData.Add(New Date(2024, 10, 15).AddDays(-k), 50, 52, 49, 51, 1000)
+            Next
+            oChart.SetData(oStockData)
+
+            Dim oBuilder As Object = GetType(Chart.ChartView).GetField("oLabelBuilder", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oView)
+            Dim oMonths As Func(Of List(Of String)) = Function() CType(oBuilder.GetType.GetProperty("XLabels").GetValue(oBuilder), IEnumerable).Cast(Of Object) _
+                .Where(Function(x) CBool(x.GetType.GetField("IsMonth").GetValue(x))).Select(Function(x) CStr(x.GetType.GetField("Title").GetValue(x))).ToList
+            Assert.True(UiHelper.Pump(Function() oMonths().Count > 0))
+            ' April's label falls on the pane's first week, which bears none.
+            Assert.Equal({"May", "Jun", "Jul", "Aug", "Sep", "Oct"}, oMonths().ToArray)
         End Using
     End Sub
 
