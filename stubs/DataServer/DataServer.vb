@@ -139,6 +139,8 @@ Public Class DataServer
 
             Case Server.ServerDataType.Search
                 For Each oGroup As StockData.DataGroup In GetRanked(0, "OverallRating")
+                    ' the whole shares that the request's investment value buys at the last price
+                    If oRequest.InvestmentValue > 0 Then oGroup.ProfileData.Shares = Math.Floor(oRequest.InvestmentValue / oGroup.ProfileData.Price)
                     If IsMatch(oGroup.ProfileData, oRequest) Then oResponse.Data.Add(oGroup)
                     If oRequest.MaxResults > 0 AndAlso oResponse.Data.Count >= oRequest.MaxResults Then Exit For
                 Next
@@ -197,6 +199,8 @@ Public Class DataServer
                 .Growth6Mo = oStockData.GetGrowth(0, 126)
                 .Growth1Yr = oStockData.GetGrowth(0, nCount - 1)
                 .Volatility = Math.Abs(oStockData.GetVolatility(0, 21))
+                .ProjReturn = oStockData.GetGrowthProjection(0, nCount - 1)
+                .ProjPrice = .Price * (1 + .ProjReturn)
             End If
         End With
 

@@ -154,8 +154,9 @@ Public Class MainTests
     Public Sub Screener_SendsItsCriteria_AndAResultIsAnalyzed()
         Using oUi As New UiHelper
             Dim oMain As Main = StartMain(oUi)
-            ' Through the wizard's pages to OK, with the default criteria: US stocks.
+            ' Through the wizard's pages to OK, with the default criteria (US stocks) and 5,000 to invest.
             oUi.OnDialog = Sub(f)
+                               f.Controls.Find("txtInvestmentValue", True)(0).Text = "5000"
                                Dim oWizard As Wizard = UiHelper.GetMember(Of Wizard)(f, "Wizard")
                                For i As Integer = 1 To oWizard.Pages.Count
                                    oWizard.Next()
@@ -168,6 +169,9 @@ Public Class MainTests
             Dim lSymbols As List(Of String) = oResults.Controls.Cast(Of InvestmentDetail).Select(Function(d) d.Data.ProfileData.Symbol).ToList
             Assert.Equal({"ACME", "BRVO", "CLRA", "DYNX"}, lSymbols.OrderBy(Function(x) x).ToArray)
             Assert.Equal(1, GetControl(Of TabControl)(oMain, "MainTab").SelectedIndex)
+            ' The whole shares that 5,000 buys at the last price.
+            Dim oClara As StockData.Profile = oResults.Controls.Cast(Of InvestmentDetail).First(Function(d) d.Data.ProfileData.Symbol = "CLRA").Data.ProfileData
+            Assert.Equal(CLng(Math.Floor(5000 / oClara.Price)), oClara.Shares)
 
             ' Analyze on a result.
             Dim oResult As InvestmentDetail = oResults.Controls.Cast(Of InvestmentDetail).First(Function(d) d.Data.ProfileData.Symbol = "DYNX")
