@@ -10,11 +10,11 @@ out=$(mktemp)
 # The runner runs from the tests' folder, which is then the program's own folder (Application.ExecutablePath):
 # the files that MilaTro ships, such as MilaTro/License.rtf, are found there.
 (cd tests/MilaTro.Tests/bin/Debug/net48 && cp -n "$(dirname "$runner")"/xunit.* . &&
-  MONO_IOMAP=all xvfb-run -a mono xunit.console.exe MilaTro.Tests.dll -noshadow -verbose "$@") 2>&1 | tee "$out"
+  MONO_IOMAP=all xvfb-run -a timeout 300 mono xunit.console.exe MilaTro.Tests.dll -noshadow -verbose "$@") 2>&1 | tee "$out"
 line=$(grep -E 'Total: [0-9]+' "$out" | tail -n 1)
 if [ -z "$line" ]; then
-  # Mono can stop while it unloads the test domain, after the last test and before the summary:
-  # then the per-test lines count, once every test has finished.
+  # Mono can stop, or hang until the timeout above ends it, while it unloads the test domain, after
+  # the last test and before the summary: then the per-test lines count, once every test has finished.
   grep -q 'Finished: *MilaTro.Tests' "$out" || { echo "0 passed, 1 failed"; rm -f "$out"; exit 1; }
   finished=$(grep -c '\[FINISHED\]' "$out"); fails=$(grep -c '\[FAIL\]' "$out")
   line="Total: $finished, Errors: 0, Failed: $fails, Skipped: 0"
