@@ -166,11 +166,12 @@ Public Class Database
 
     ' check a filename is set and theres data in table columns
     If (Not String.IsNullOrEmpty(m_sFilePath)) AndAlso (Not IsNothing(m_oDataTable)) AndAlso (m_oDataTable.Columns.Count > 0) Then
+      Dim xmlOut As Xml.XmlTextWriter = Nothing
       Try
 
         ' The writer creates the file or overwrites an existing one before anything else is
         ' written.
-        Dim xmlOut As Xml.XmlTextWriter = New Xml.XmlTextWriter(m_sFilePath, System.Text.Encoding.UTF8)
+        xmlOut = New Xml.XmlTextWriter(m_sFilePath, System.Text.Encoding.UTF8)
 
         ' check xml writer has started
         If (Not IsNothing(xmlOut)) Then
@@ -208,7 +209,9 @@ Public Class Database
             ' write row columns
             For Each oColumn As DataColumn In m_oDataTable.Columns
               ' write column and its value
-              xmlOut.WriteElementString(oColumn.ColumnName, oRow(oColumn).ToString)
+              If Not IsDBNull(oRow(oColumn)) Then
+                xmlOut.WriteElementString(oColumn.ColumnName, oRow(oColumn).ToString)
+              End If
             Next
 
             ' end of row
@@ -232,6 +235,10 @@ Public Class Database
           bFlag = True
         End If
       Catch ex As Exception
+      Finally
+        If (Not IsNothing(xmlOut)) Then
+          xmlOut.Close()
+        End If
       End Try
     End If
     Return bFlag
