@@ -23,7 +23,7 @@ Public Class SQLHandler
 
         Dim ds As DataSet = ExecDataset("Select * From " & sTableName & " Where 1=0")
 
-        If ds Is Nothing Then
+        If ds Is Nothing OrElse ds.Tables.Count = 0 Then
             'raise error
             Throw New ApplicationException("Could not load schema for table: " & sTableName)
         End If
@@ -44,8 +44,6 @@ Public Class SQLHandler
             oConn.Open()
             oDA = New SqlDataAdapter(sSQL, oConn)
             oDA.Fill(oDS)
-        Catch ex As Exception
-
         Finally
             oConn.Close()
         End Try
@@ -190,7 +188,7 @@ Public Class SQLHandler
     Public Function ExecScalar(ByVal sSQL As String) As Object
         ' runs a sql statement and returns a scalar value
         Dim oCmd As SqlCommand
-        Dim oConn As SqlConnection
+        Dim oConn As SqlConnection = Nothing
 
         Try
             ' get a connection object which SHOULD equal the connection object for the table itself
@@ -200,11 +198,12 @@ Public Class SQLHandler
             oConn.Open()
             oCmd = New SqlCommand(sSQL, oConn)
             ExecScalar = oCmd.ExecuteScalar
-            oConn.Close()
 
         Catch ex As Exception
             'Data Exception occurred, wrap it on top of an application level one
             Throw New Exception("Could not run statement: " & sSQL, ex)
+        Finally
+            If oConn IsNot Nothing Then oConn.Close()
         End Try
 
     End Function
@@ -236,8 +235,6 @@ Public Class SQLHandler
             oDa = New SqlDataAdapter(oCmd)
             oDa.Fill(oDs)
             Return oDs
-
-        Catch ex As Exception
 
         Finally
             oConn.Close()
@@ -280,8 +277,6 @@ Public Class SQLHandler
             ' run the command
             oCmd.ExecuteNonQuery()
 
-        Catch ex As Exception
-
         Finally
             oConn.Close()
         End Try
@@ -310,8 +305,6 @@ Public Class SQLHandler
             End If
             ' run the command
             iValue = oCmd.ExecuteScalar
-
-        Catch ex As Exception
 
         Finally
             oConn.Close()
@@ -357,7 +350,7 @@ Public Class SQLHandler
         Dim sParams As String = ""
         For Each o As Object In Params
             If IsNumeric(o) Then
-                sParams = sParams & o & ","
+                sParams = sParams & Convert.ToString(o, System.Globalization.CultureInfo.InvariantCulture) & ","
             Else
                 sParams = sParams & "'" & Replace(o & "", "'", "''") & "',"
             End If
