@@ -200,7 +200,9 @@ Public Class Main
                 Me.oApp.Server.DataRequest.Type = Server.ServerDataType.Report
                 Me.oApp.Server.DataRequest.Name = oReport.Name
                 ' The market ID comes from the index combo on the Market tab.
-                Me.oApp.Server.DataRequest.MarketID = CInt(CType(Me.cbbIndexes.SelectedItem, ListItem).Value)
+                If (Not IsNothing(Me.cbbIndexes.SelectedItem)) Then
+                    Me.oApp.Server.DataRequest.MarketID = CInt(CType(Me.cbbIndexes.SelectedItem, ListItem).Value)
+                End If
 
                 Me.InitializeServer()
 
@@ -1078,6 +1080,11 @@ Public Class Main
     End Sub
 
     Private Sub DataError(ByVal sErrorMsg As String)
+        If (Me.InvokeRequired) Then
+            Me.Invoke(New DataError_Delegate(AddressOf DataError), sErrorMsg)
+            Return
+        End If
+
         Me.oThreadHandler.Close()
 
         ' Report controls are enabled again on any failed request, whatever kind of request
@@ -1120,6 +1127,7 @@ Public Class Main
     Private Delegate Sub LoadMarketCompleted_Delegate()
     Private Delegate Sub LoadReportCompleted_Delegate()
     Private Delegate Sub SearchCompleted_Delegate()
+    Private Delegate Sub DataError_Delegate(ByVal sErrorMsg As String)
 
 #End Region
 
