@@ -405,8 +405,8 @@ Public Class AppHandler
         If Not IsNothing(m_iSplashImage) Then oSplashDlg.BackgroundImage = m_iSplashImage
         oSplashDlg.Version = oAppConfig.Version
         oSplashDlg.Copyright = oAppConfig.Copyright
-        System.Windows.Forms.Application.Run(oSplashDlg)
         oSplashDlg.Start()
+        System.Windows.Forms.Application.Run(oSplashDlg)
     End Sub
 
     Private Sub DoWelcome()
@@ -730,7 +730,7 @@ Public Class AppHandler
                     oRegistry.SetValue("Y", m_oForm.DesktopBounds.Y, RegistryHandler.ValueType.Integer)
                     oRegistry.SetValue("Initialized", True, RegistryHandler.ValueType.Boolean)
                 End If
-                oRegistry.SetValue("State", m_oForm.WindowState, RegistryHandler.ValueType.Integer)
+                oRegistry.SetValue("State", If(m_oForm.WindowState = FormWindowState.Minimized, FormWindowState.Normal, m_oForm.WindowState), RegistryHandler.ValueType.Integer)
                 SaveSplitterPositions(m_oForm)
                 SaveTabPageIndexes(m_oForm)
             End If
@@ -742,7 +742,7 @@ Public Class AppHandler
     Private Sub LoadSplitterPositions(ByRef oControl As Control)
         If oControl.Controls.Count > 0 Then
             For i As Integer = 0 To oControl.Controls.Count - 1
-                If oControl.Controls(i).GetType.IsAssignableFrom(GetType(SplitContainer)) Then
+                If TypeOf oControl.Controls(i) Is SplitContainer Then
                     Dim nSplitterDistance As Integer = oRegistry.GetValue(CType(oControl.Controls.Item(i), SplitContainer).Name, CType(oControl.Controls.Item(i), SplitContainer).SplitterDistance, RegistryHandler.ValueType.Integer)
                     Dim nWidth As Integer = oRegistry.GetValue(CType(oControl.Controls.Item(i), SplitContainer).Name & "_Width", CType(oControl.Controls.Item(i), SplitContainer).Width, RegistryHandler.ValueType.Integer)
                     Dim nHeight As Integer = oRegistry.GetValue(CType(oControl.Controls.Item(i), SplitContainer).Name & "_Height", CType(oControl.Controls.Item(i), SplitContainer).Height, RegistryHandler.ValueType.Integer)
@@ -763,7 +763,7 @@ Public Class AppHandler
     Private Sub SaveSplitterPositions(ByRef oControl As Control)
         If oControl.Controls.Count > 0 Then
             For i As Integer = 0 To oControl.Controls.Count - 1
-                If oControl.Controls(i).GetType.IsAssignableFrom(GetType(SplitContainer)) Then
+                If TypeOf oControl.Controls(i) Is SplitContainer Then
                     oRegistry.SetValue(CType(oControl.Controls.Item(i), SplitContainer).Name, CType(oControl.Controls.Item(i), SplitContainer).SplitterDistance, RegistryHandler.ValueType.Integer)
                     oRegistry.SetValue(CType(oControl.Controls.Item(i), SplitContainer).Name & "_Width", CType(oControl.Controls.Item(i), SplitContainer).Width, RegistryHandler.ValueType.Integer)
                     oRegistry.SetValue(CType(oControl.Controls.Item(i), SplitContainer).Name & "_Height", CType(oControl.Controls.Item(i), SplitContainer).Height, RegistryHandler.ValueType.Integer)
@@ -780,7 +780,7 @@ Public Class AppHandler
     Private Sub LoadTabPageIndexes(ByRef oControl As Control)
         If oControl.Controls.Count > 0 Then
             For i As Integer = 0 To oControl.Controls.Count - 1
-                If oControl.Controls(i).GetType.IsAssignableFrom(GetType(TabControl)) Then
+                If TypeOf oControl.Controls(i) Is TabControl Then
                     Dim nIndex As Integer = oRegistry.GetValue(CType(oControl.Controls.Item(i), TabControl).Name, CType(oControl.Controls.Item(i), TabControl).SelectedIndex, RegistryHandler.ValueType.Integer)
                     If nIndex >= 0 AndAlso nIndex < CType(oControl.Controls.Item(i), TabControl).TabCount Then CType(oControl.Controls.Item(i), TabControl).SelectTab(nIndex)
                 End If
@@ -794,7 +794,7 @@ Public Class AppHandler
     Private Sub SaveTabPageIndexes(ByRef oControl As Control)
         If oControl.Controls.Count > 0 Then
             For i As Integer = 0 To oControl.Controls.Count - 1
-                If oControl.Controls(i).GetType.IsAssignableFrom(GetType(TabControl)) Then
+                If TypeOf oControl.Controls(i) Is TabControl Then
                     oRegistry.SetValue(CType(oControl.Controls.Item(i), TabControl).Name, CType(oControl.Controls.Item(i), TabControl).SelectedIndex, RegistryHandler.ValueType.Integer)
                 End If
 
