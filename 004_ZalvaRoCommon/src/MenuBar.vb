@@ -219,10 +219,11 @@ Partial Public Class MenuBar
     ' that strip lays it out.
     If Not (IsNothing(oMenuItem.Owner)) Then oMenuItem.Owner.Items.Remove(oMenuItem)
 
-    ' Appends when the drop-down is empty or nIndex is -1 or lower, and nIndex is then left
-    ' unchanged.
+    ' Appends when the drop-down is empty or nIndex is -1 or lower. An index of 0 or more then
+    ' moves past the appended item, so the next item follows it.
     If ((oMenu.DropDownItems.Count <= 0) Or (nIndex <= -1)) Then
       oMenu.DropDownItems.Add(oMenuItem)
+      If nIndex > -1 Then nIndex = oMenu.DropDownItems.Count
     Else
       ' Inserting advances nIndex through ByRef, so the caller's next item lands right after this
       ' one and the block keeps its order; starting at 2, three items go to 2, 3 and 4.

@@ -29,6 +29,7 @@ Public Class ToolBarComponent
     Private Sub BuildTool(ByRef oToolStrip As ToolStrip, ByVal oToolItem As ToolStripItem, ByRef nIndex As Integer)
         If oToolStrip.Items.Count <= 0 Or nIndex <= -1 Then
             oToolStrip.Items.Add(oToolItem)
+            If nIndex > -1 Then nIndex = oToolStrip.Items.Count
         Else
             oToolStrip.Items.Insert(nIndex, oToolItem)
             ' Advancing the caller's index keeps each insert after the previous one, so index 2

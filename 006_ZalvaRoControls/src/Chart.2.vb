@@ -694,11 +694,12 @@ End Sub
 
 Private Sub BuildMenu(ByRef oMenu As ToolStripMenuItem, ByVal oMenuItem As ToolStripItem, ByRef nIndex As Integer)
 
-    ' When the menu is empty or nIndex is -1 or lower, the item is appended and nIndex is not
-    ' advanced.
+    ' When the menu is empty or nIndex is -1 or lower, the item is appended. An index of 0 or
+    ' more then moves past it, so the next item follows it.
     If (oMenu.DropDownItems.Count <= 0) Or (nIndex <= -1) Then
 
         oMenu.DropDownItems.Add(oMenuItem)
+        If nIndex > -1 Then nIndex = oMenu.DropDownItems.Count
     Else
         oMenu.DropDownItems.Insert(nIndex, oMenuItem)
         ' nIndex is ByRef and moves past the inserted item, so successive calls keep their items
