@@ -154,12 +154,19 @@ Dim oGrp2 As Graphics
         End If
     
         
-        oBmp2 = New Bitmap(oSel.Width, oSel.Height, CType(oSel, PictureBox).CreateGraphics)
+        Using oGrpSel As Graphics = CType(oSel, PictureBox).CreateGraphics
+            oBmp2 = New Bitmap(oSel.Width, oSel.Height, oGrpSel)
+        End Using
 
         oGrp2 = Graphics.FromImage(oBmp2)
 
-        oGrp2.FillRectangle(New SolidBrush(cPointer), New RectangleF(0, 0, oSel.Width, oSel.Height))
+        Using oBrush As New SolidBrush(cPointer)
+            oGrp2.FillRectangle(oBrush, New RectangleF(0, 0, oSel.Width, oSel.Height))
+        End Using
+        oGrp2.Dispose()
+        Dim oOldImage As Image = CType(oSel, PictureBox).Image
         CType(oSel, PictureBox).Image = oBmp2
+        If IsNothing(oOldImage) = False Then oOldImage.Dispose()
         
         oSel.BringToFront()
 
@@ -227,12 +234,19 @@ Dim oGrp2 As Graphics
             oSel.Location = New Point(-1, -1)
         End If
     
-        oBmp2 = New Bitmap(oSel.Width, oSel.Height, CType(oSel, PictureBox).CreateGraphics)
+        Using oGrpSel As Graphics = CType(oSel, PictureBox).CreateGraphics
+            oBmp2 = New Bitmap(oSel.Width, oSel.Height, oGrpSel)
+        End Using
 
         oGrp2 = Graphics.FromImage(oBmp2)
 
-        oGrp2.FillRectangle(New SolidBrush(cPointer), New RectangleF(0, 0, oSel.Width, oSel.Height))
+        Using oBrush As New SolidBrush(cPointer)
+            oGrp2.FillRectangle(oBrush, New RectangleF(0, 0, oSel.Width, oSel.Height))
+        End Using
+        oGrp2.Dispose()
+        Dim oOldImage As Image = CType(oSel, PictureBox).Image
         CType(oSel, PictureBox).Image = oBmp2
+        If IsNothing(oOldImage) = False Then oOldImage.Dispose()
 
         oSel.BringToFront()
 
@@ -319,6 +333,8 @@ Dim bExists As Boolean
 
         If bExists Then
             Controls.Remove(oSel)
+            If IsNothing(CType(oSel, PictureBox).Image) = False Then CType(oSel, PictureBox).Image.Dispose()
+            oSel.Dispose()
         End If
 
         nIndex += 1
@@ -601,6 +617,10 @@ Private Sub KillVerticalSelection()
 Dim nChart As Integer
 Dim oRect As RectangleF
 
+    ' NaN marks that no vertical selection is fixed. The selector handlers and SetVerticalHover
+    ' test for it.
+    Me.m_nSelectionPos = Double.NaN
+
     If IsNothing(oCharts) = False Then
         For nChart = 0 To oCharts.Count - 1 Step 1
 
@@ -610,17 +630,13 @@ Dim oRect As RectangleF
         Next
     End If
 
-    ' NaN marks that no vertical selection is fixed. The selector handlers and SetVerticalHover
-    ' test for it.
-    Me.m_nSelectionPos = Double.NaN
-
 End Sub
 
 Private Sub KillHorizontalSelection()
 
-    SetHorizontalHover(-1)
-
     Me.m_nHorizontalSelectionPos = Double.NaN
+
+    SetHorizontalHover(-1)
 
 End Sub
 
