@@ -136,7 +136,10 @@ Partial Public Class Chart
 				Dim oSF As New StringFormat
 				oSF.Alignment = StringAlignment.Center
 				oSF.LineAlignment = StringAlignment.Center
-				e.Graphics.DrawString(m_sTitle, m_fTitleFont, New SolidBrush(m_cTitleColor), oTitleRect, oSF)
+				Using oTitleBrush As New SolidBrush(m_cTitleColor)
+					e.Graphics.DrawString(m_sTitle, m_fTitleFont, oTitleBrush, oTitleRect, oSF)
+				End Using
+				oSF.Dispose()
 
 				' Theme colours are copied into every pane on each paint, so a changed setting
 				' shows at the next redraw.
