@@ -110,7 +110,7 @@ Partial Public Class Chart
 
                     Dim oXAxisRect As RectangleF = Nothing
                     oXAxisRect.X = oIntraRect.Left
-                    oXAxisRect.Y = oIntraRect.Bottom + 3.0F
+                    oXAxisRect.Y = oIntraRect.Bottom + m_nXAxisLineWidth
                     oXAxisRect.Width = oIntraRect.Width
                     oXAxisRect.Height = m_nXAxisHeight
                     ' With data, the sizer moves under the x-axis label strip and lines up with
@@ -129,9 +129,13 @@ Partial Public Class Chart
                     ' example when the control is too small for the title and label strips.
                     If oIntraRect.Bottom > oIntraRect.Top And oIntraRect.Right > oIntraRect.Left Then
                         If Not String.IsNullOrEmpty(m_sTitle) Then
-                            oGraphics.DrawString(m_sTitle, m_fTitleFont, New SolidBrush(m_cTitleColor), oTitleRect, oSF)
+                            Dim oTitleBrush As New SolidBrush(m_cTitleColor)
+                            oGraphics.DrawString(m_sTitle, m_fTitleFont, oTitleBrush, oTitleRect, oSF)
+                            oTitleBrush.Dispose()
                         End If
-                        oGraphics.FillRectangle(New SolidBrush(m_cBackgroundColor), oIntraRect)
+                        Dim oBackgroundBrush As New SolidBrush(m_cBackgroundColor)
+                        oGraphics.FillRectangle(oBackgroundBrush, oIntraRect)
+                        oBackgroundBrush.Dispose()
 
                         oLabelBuilder.XLabelFont = m_fXAxisTextFont
                         oLabelBuilder.YLabelFont = m_fYAxisTextFont
@@ -160,11 +164,13 @@ Partial Public Class Chart
                         If m_bShowXAxisLabels Then
                             oSF.Alignment = StringAlignment.Center
                             oSF.LineAlignment = StringAlignment.Far
+                            Dim oXTextBrush As New SolidBrush(m_cXAxisTextColor)
                             For Each oXLabel As LabelBuilder.XLabel In oLabelBuilder.XLabels
                                 ' With the far line alignment, each label ends at the bottom of
                                 ' the x-axis strip, so the text sits inside that strip.
-                                oGraphics.DrawString(oXLabel.Title, m_fXAxisTextFont, New SolidBrush(m_cXAxisTextColor), CSng(oXLabel.X), oXAxisRect.Bottom, oSF)
+                                oGraphics.DrawString(oXLabel.Title, m_fXAxisTextFont, oXTextBrush, CSng(oXLabel.X), oXAxisRect.Bottom, oSF)
                             Next
+                            oXTextBrush.Dispose()
                         End If
 
 
@@ -172,13 +178,15 @@ Partial Public Class Chart
                         ' Each y label is drawn twice. One copy is right-aligned to end at the
                         ' left strip's edge, and the other is left-aligned from the right strip's
                         ' edge.
+                        Dim oYTextBrush As New SolidBrush(m_cYAxisTextColor)
                         For Each oYLabel As LabelBuilder.YLabel In oLabelBuilder.YLabels
                             oSF.Alignment = StringAlignment.Far
-                            oGraphics.DrawString(oYLabel.Title, m_fYAxisTextFont, New SolidBrush(m_cYAxisTextColor), oYAxisRect.Right, CSng(oYLabel.Y), oSF)
+                            oGraphics.DrawString(oYLabel.Title, m_fYAxisTextFont, oYTextBrush, oYAxisRect.Right, CSng(oYLabel.Y), oSF)
 
                             oSF.Alignment = StringAlignment.Near
-                            oGraphics.DrawString(oYLabel.Title, m_fYAxisTextFont, New SolidBrush(m_cYAxisTextColor), oYAxisRectRight.Left, CSng(oYLabel.Y), oSF)
+                            oGraphics.DrawString(oYLabel.Title, m_fYAxisTextFont, oYTextBrush, oYAxisRectRight.Left, CSng(oYLabel.Y), oSF)
                         Next
+                        oYTextBrush.Dispose()
 
                         ' Grid order: sub-lines at non-month x labels first, then horizontal
                         ' sub-lines, then month lines last, so month lines paint over the others.
@@ -189,8 +197,9 @@ Partial Public Class Chart
                                 Dim ptVertical1 As PointF = New PointF(CSng(oXLabel.X), oIntraRect.Top)
                                 Dim ptVertical2 As PointF = New PointF(CSng(oXLabel.X), oIntraRect.Bottom)
                                 If Not oXLabel.IsMonth Then
-                                    oGraphics.DrawLine(New Pen(m_cXAxisGridSubLineColor, m_nXAxisGridSubLineWidth), _
-                                                        ptVertical1, ptVertical2)
+                                    Dim oXSubPen As New Pen(m_cXAxisGridSubLineColor, m_nXAxisGridSubLineWidth)
+                                    oGraphics.DrawLine(oXSubPen, ptVertical1, ptVertical2)
+                                    oXSubPen.Dispose()
                                 End If
                             End If
                         Next
@@ -199,8 +208,9 @@ Partial Public Class Chart
                             If Not oYLabel.IsAxis Then
                                 Dim ptHorizontal1 As PointF = New PointF(oIntraRect.Left, CSng(oYLabel.Y))
                                 Dim ptHorizontal2 As PointF = New PointF(oIntraRect.Right, CSng(oYLabel.Y))
-                                oGraphics.DrawLine(New Pen(m_cYAxisGridSubLineColor, m_nYAxisGridSubLineWidth), _
-                                                    ptHorizontal1, ptHorizontal2)
+                                Dim oYSubPen As New Pen(m_cYAxisGridSubLineColor, m_nYAxisGridSubLineWidth)
+                                oGraphics.DrawLine(oYSubPen, ptHorizontal1, ptHorizontal2)
+                                oYSubPen.Dispose()
                             End If
                         Next
 
@@ -209,8 +219,9 @@ Partial Public Class Chart
                                 Dim ptVertical1 As PointF = New PointF(CSng(oXLabel.X), oIntraRect.Top)
                                 Dim ptVertical2 As PointF = New PointF(CSng(oXLabel.X), oIntraRect.Bottom)
                                 If oXLabel.IsMonth Then
-                                    oGraphics.DrawLine(New Pen(m_cXAxisGridLineColor, m_nXAxisGridLineWidth), _
-                                                        ptVertical1, ptVertical2)
+                                    Dim oMonthPen As New Pen(m_cXAxisGridLineColor, m_nXAxisGridLineWidth)
+                                    oGraphics.DrawLine(oMonthPen, ptVertical1, ptVertical2)
+                                    oMonthPen.Dispose()
                                 End If
                             End If
                         Next
@@ -343,6 +354,7 @@ Partial Public Class Chart
                         ptVerticalEnd = New PointF(oIntraRect.Right, oIntraRect.Bottom)
                         oGraphics.DrawLine(oPen, ptVertical, ptVerticalEnd)
 
+                        oPen.Dispose()
                         oPen = New Pen(m_cXAxisLineColor, m_nXAxisLineWidth)
                         Dim ptHorizontal As PointF = New PointF(oIntraRect.Left, oIntraRect.Top)
                         Dim ptHorizontalEnd As PointF = New PointF(oIntraRect.Right, oIntraRect.Top)
@@ -351,6 +363,7 @@ Partial Public Class Chart
                         ptHorizontal = New PointF(oIntraRect.Left, oIntraRect.Bottom)
                         ptHorizontalEnd = New PointF(oIntraRect.Right, oIntraRect.Bottom)
                         oGraphics.DrawLine(oPen, ptHorizontal, ptHorizontalEnd)
+                        oPen.Dispose()
 
 
                     End If
@@ -377,14 +390,24 @@ Partial Public Class Chart
                     gp1.AddLine(New Point(CInt(oSizingRect.Left), CInt(oSizingRect.Top + 6.0F)), New Point(CInt(oSizingRect.Right), CInt(oSizingRect.Top + 6.0F)))
                     gp1.AddLine(New Point(CInt(oSizingRect.Right), CInt(oSizingRect.Top + 6.0F)), New Point(CInt(oSizingRect.Right - 5.0F), CInt(oSizingRect.Top)))
                     gp1.AddLine(New Point(CInt(oSizingRect.Right - 5.0F), CInt(oSizingRect.Top)), New Point(CInt(oSizingRect.Left), CInt(oSizingRect.Top + 6.0F)))
-                    oGraphics.FillRegion(New SolidBrush(oBackColor), New Region(gp1))
+                    Dim oSizerBrush1 As New SolidBrush(oBackColor)
+                    Dim oSizerRegion1 As New Region(gp1)
+                    oGraphics.FillRegion(oSizerBrush1, oSizerRegion1)
+                    oSizerRegion1.Dispose()
+                    oSizerBrush1.Dispose()
+                    gp1.Dispose()
                     Dim gp2 As GraphicsPath = New GraphicsPath()
                     ' The lower triangle has its base 5 px above the bottom and its tip at the
                     ' bottom, so it points down.
                     gp2.AddLine(New Point(CInt(oSizingRect.Left), CInt(oSizingRect.Bottom - 5.0F)), New Point(CInt(oSizingRect.Right), CInt(oSizingRect.Bottom - 5.0F)))
                     gp2.AddLine(New Point(CInt(oSizingRect.Right), CInt(oSizingRect.Bottom - 5.0F)), New Point(CInt(oSizingRect.Right - 5.0F), CInt(oSizingRect.Bottom)))
                     gp2.AddLine(New Point(CInt(oSizingRect.Right - 5.0F), CInt(oSizingRect.Bottom)), New Point(CInt(oSizingRect.Left), CInt(oSizingRect.Bottom - 5.0F)))
-                    oGraphics.FillRegion(New SolidBrush(oTextColor), New Region(gp2))
+                    Dim oSizerBrush2 As New SolidBrush(oTextColor)
+                    Dim oSizerRegion2 As New Region(gp2)
+                    oGraphics.FillRegion(oSizerBrush2, oSizerRegion2)
+                    oSizerRegion2.Dispose()
+                    oSizerBrush2.Dispose()
+                    gp2.Dispose()
 
                     ' Records the full sizer rectangle. It is Nothing whenever the sizer is
                     ' hidden, and unchanged when oGraphics is Nothing.
@@ -398,7 +421,9 @@ Partial Public Class Chart
                 ' instead of the plot. This runs after the sizer, which already took its strip.
                 If oLabelBuilder.Data.Count <= 0 Then
                     oRect.Height = oRect.Height - m_nMargin
-                    oGraphics.FillRectangle(New SolidBrush(m_cBackgroundColor), oRect)
+                    Dim oNoChartBrush As New SolidBrush(m_cBackgroundColor)
+                    oGraphics.FillRectangle(oNoChartBrush, oRect)
+                    oNoChartBrush.Dispose()
 
                     Dim ptVertical As PointF = New PointF(oRect.Left, oRect.Top)
                     Dim ptVertical2 As PointF = New PointF(oRect.Left, oRect.Bottom)
@@ -408,6 +433,7 @@ Partial Public Class Chart
                     oGraphics.DrawLine(oPen, ptVertical, ptVertical2)
                     oGraphics.DrawLine(oPen, ptVertical3, ptVertical4)
 
+                    oPen.Dispose()
                     ptVertical = New PointF(oRect.Left, oRect.Top)
                     ptVertical2 = New PointF(oRect.Right, oRect.Top)
                     ptVertical3 = New PointF(oRect.Left, oRect.Bottom)
@@ -416,7 +442,10 @@ Partial Public Class Chart
                     oGraphics.DrawLine(oPen, ptVertical, ptVertical2)
                     oGraphics.DrawLine(oPen, ptVertical3, ptVertical4)
 
-                    oGraphics.DrawString("No Chart Available", m_fTitleFont, New SolidBrush(m_cTitleColor), oRect, oSF)
+                    oPen.Dispose()
+                    Dim oNoChartTextBrush As New SolidBrush(m_cTitleColor)
+                    oGraphics.DrawString("No Chart Available", m_fTitleFont, oNoChartTextBrush, oRect, oSF)
+                    oNoChartTextBrush.Dispose()
                 End If
             End If
         End Sub
@@ -443,7 +472,9 @@ Partial Public Class Chart
                 ' A bitmap needs a positive width and height, so an empty rectangle hides the
                 ' legend instead.
                 If oRect.Width > 0.0F AndAlso oRect.Height > 0.0F Then
-                    Dim oBitmap As Bitmap = New Bitmap(CInt(oRect.Width), CInt(oRect.Height), m_oLegend.CreateGraphics())
+                    Dim oLegendGraphics As Graphics = m_oLegend.CreateGraphics()
+                    Dim oBitmap As Bitmap = New Bitmap(CInt(oRect.Width), CInt(oRect.Height), oLegendGraphics)
+                    oLegendGraphics.Dispose()
                     Dim oGraphics As Graphics = Graphics.FromImage(oBitmap)
 
                     Dim oSF As StringFormat = New StringFormat()
@@ -471,9 +502,10 @@ Partial Public Class Chart
                         nLastRowWidth = oFontSize.Width + m_nLegendColorWidth
                         nRowWidth = nRowWidth + nLastRowWidth
                         If nRowWidth > (oRect.Width - 2.0F) Then
-                            nRowWidth = 0.0
+                            nRowWidth = nLastRowWidth
                             nTotalRowHeight = nTotalRowHeight + nRowHeight
                         End If
+                        nRowWidth = nRowWidth + m_nLegendColorWidth
                         If nLastRowWidth > nTotalRowWidth Then
                             nTotalRowWidth = nLastRowWidth
                         End If
@@ -514,7 +546,7 @@ Partial Public Class Chart
                                 nLastRowWidth = oFontSize.Width
                                 oLabelRect.Width = nLastRowWidth + m_nLegendColorWidth
 
-                                If (oLabelRect.Right > m_oLegendRect.Right) And Not (oLabelRect.X = m_oLegendRect.Left And oLabelRect.Y = m_oLegendRect.Top) Then 'no line break on the first pass
+                                If (oLabelRect.Right > oNewRect.Right) And Not (oLabelRect.X = oNewRect.Left And oLabelRect.Y = oNewRect.Top) Then 'no line break on the first pass
                                     oLabelRect.X = oNewRect.Left
                                     oLabelRect.Y = oLabelRect.Y + nRowHeight
                                 End If
@@ -545,9 +577,16 @@ Partial Public Class Chart
                         End If
                         ' The bitmap is assigned even when no entries were drawn, which replaces
                         ' any previous legend image.
+                        oGraphics.Dispose()
+                        Dim oOldImage As Image = m_oLegend.Image
                         m_oLegend.Image = oBitmap
+                        If Not IsNothing(oOldImage) Then
+                            oOldImage.Dispose()
+                        End If
                     Else
                         m_oLegend.Visible = False
+                        oGraphics.Dispose()
+                        oBitmap.Dispose()
                     End If
                 Else
                     m_oLegend.Visible = False
