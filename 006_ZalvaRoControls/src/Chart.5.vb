@@ -61,13 +61,15 @@ Partial Public Class Chart
 
                     nLegendWidth += nLegendLabelWidth
 
-                    ' This first pass only estimates how many rows are needed. When a label
-                    ' overflows, the running width restarts at zero without counting that
-                    ' label, so this count can differ from the drawing pass below.
+                    ' This first pass counts the rows the drawing pass below will use. A label
+                    ' that overflows starts the next row, and each entry then takes one more
+                    ' swatch width after its label.
                     If nLegendWidth > (oRect.Width - 2) Then
-                        nLegendWidth = 0
+                        nLegendWidth = nLegendLabelWidth
                         nTotalHeight += nLegendHeight
                     End If
+
+                    nLegendWidth += m_nLegendColorWidth
 
                     If nLegendLabelWidth > nLegendMaxWidth Then nLegendMaxWidth = nLegendLabelWidth
 
@@ -128,8 +130,10 @@ Partial Public Class Chart
                         ' 72.
                         oLegendRect.X += m_nLegendColorWidth
 
-                        oGraphics.FillEllipse(New SolidBrush(oSeries.Color), oLegendColorRect)
-                        oGraphics.DrawString(sLegendText, m_fLegendFont, New SolidBrush(m_cLegendTextColor), oLegendRect, oFormat)
+                        Using oColorBrush As New SolidBrush(oSeries.Color), oTextBrush As New SolidBrush(m_cLegendTextColor)
+                            oGraphics.FillEllipse(oColorBrush, oLegendColorRect)
+                            oGraphics.DrawString(sLegendText, m_fLegendFont, oTextBrush, oLegendRect, oFormat)
+                        End Using
                         oLegendRect.X = oLegendRect.Right
 
                     Next
@@ -218,6 +222,7 @@ Partial Public Class Chart
                 End If
 
                 oGraphics.DrawLine(oPen, nPoint, _nPoint)
+                oPen.Dispose()
 
             End If
 
@@ -225,7 +230,7 @@ Partial Public Class Chart
 
         ''' <summary>
         ''' Draws a horizontal reference line at one value across the full width of the
-        ''' rectangle. Unlike the series drawers, its scale has no 0.001 added to the range.
+        ''' rectangle. Like the series drawers, its scale has 0.001 added to the range.
         ''' </summary>
         Private Sub DrawSubLine(ByRef oGraphics As Graphics, ByVal oRect As RectangleF, ByVal oStyle As Chart.LineStyle, ByVal clrColor As Color, ByVal nWidth As Integer, ByVal nYValue As Double)
 
@@ -233,7 +238,7 @@ Partial Public Class Chart
 
                 Dim oPen As Pen
 
-                Dim nFactor As Double = oRect.Height / (m_nMaxValue - m_nMinValue)
+                Dim nFactor As Double = oRect.Height / ((m_nMaxValue - m_nMinValue) + 0.001)
 
                 nYValue = (nYValue - m_nMinValue) * nFactor
 
@@ -251,6 +256,7 @@ Partial Public Class Chart
                 End If
 
                 oGraphics.DrawLine(oPen, nPoint, _nPoint)
+                oPen.Dispose()
 
             End If
 
@@ -295,6 +301,7 @@ Partial Public Class Chart
                 oRectBar.Height = Math.Abs(nYValue - nYValue2)
 
                 oGraphics.FillRectangle(oBrush, oRectBar)
+                oBrush.Dispose()
 
             End If
 
@@ -461,6 +468,10 @@ Partial Public Class Chart
                     End If
 
                 End If
+
+                oPen.Dispose()
+                oBodyBrush.Dispose()
+                oFocusBrush.Dispose()
 
             End If
 
@@ -714,6 +725,10 @@ Partial Public Class Chart
                 If m_oIndicatorType <> Indicator.IndicatorType.None Then
 
                     m_oType = SeriesType.Indicator
+                    ' Only the caller's own assignments stay marked as set afterwards.
+                    Dim bSetName As Boolean = m_bSetName, bSetTitle As Boolean = m_bSetTitle, bSetLineType As Boolean = m_bSetLineType, bSetLineStyle As Boolean = m_bSetLineStyle
+                    Dim bSetWidth As Boolean = m_bSetWidth, bSetColor As Boolean = m_bSetColor, bSetColor2 As Boolean = m_bSetColor2, bSetMinValue As Boolean = m_bSetMinValue
+                    Dim bSetSubLineStyle As Boolean = m_bSetSubLineStyle, bSetSubLineWidth As Boolean = m_bSetSubLineWidth, bSetSubLineColor As Boolean = m_bSetSubLineColor, bSetMaxValue As Boolean = m_bSetMaxValue
                     ' Locking here means a property already assigned by the caller keeps its
                     ' value. Only properties never set take the indicator's default.
                     IsLocked = True
@@ -739,6 +754,10 @@ Partial Public Class Chart
                     ' overwrites them.
                     Parameters = oIndicator.Parameters
                     IsGroup = oIndicator.IsGroup
+
+                    m_bSetName = bSetName : m_bSetTitle = bSetTitle : m_bSetLineType = bSetLineType : m_bSetLineStyle = bSetLineStyle
+                    m_bSetWidth = bSetWidth : m_bSetColor = bSetColor : m_bSetColor2 = bSetColor2 : m_bSetMinValue = bSetMinValue
+                    m_bSetSubLineStyle = bSetSubLineStyle : m_bSetSubLineWidth = bSetSubLineWidth : m_bSetSubLineColor = bSetSubLineColor : m_bSetMaxValue = bSetMaxValue
 
                     ' The series is unlocked again, so later assignments change any property.
                     IsLocked = False
@@ -876,10 +895,11 @@ Partial Public Class Chart
                 Return m_nMinValue
             End Get
             Set(ByVal value As Double)
-                ' This setter checks the lock but never sets m_bSetMinValue itself. The same
-                ' holds for MaxValue.
+                ' This setter follows the same lock rule as the others. The same holds for
+                ' MaxValue.
                 If m_bSetMinValue = False Or m_bIsLocked = False Then
                     m_nMinValue = value
+                    m_bSetMinValue = True
                 End If
             End Set
         End Property
@@ -891,6 +911,7 @@ Partial Public Class Chart
             Set(ByVal value As Double)
                 If m_bSetMaxValue = False Or m_bIsLocked = False Then
                     m_nMaxValue = value
+                    m_bSetMaxValue = True
                 End If
             End Set
         End Property
