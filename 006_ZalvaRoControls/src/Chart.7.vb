@@ -123,7 +123,7 @@ Partial Public Class Chart
                                     ' as "5".
                                     oLabelEx.Title = CInt(dLabelDayDate.ToString("dd")).ToString
                                     oLabelEx.X = oRect.Left + (nLastPosX * nIndexCurrent)
-                                    oLabelEx.IsAxis = CBool(IIf((oLabel.X <= oRect.Left) Or (oLabel.X >= oRect.Right), True, False))
+                                    oLabelEx.IsAxis = CBool(IIf((oLabelEx.X <= oRect.Left) Or (oLabelEx.X >= oRect.Right), True, False))
                                     oLabelEx.IsMonth = False
                                     oLabels.Add(oLabelEx)
                                     nSkip = 0
@@ -351,6 +351,7 @@ Partial Public Class Chart
                 ' to Bar. Because the LineType setter forces the width to 0 for Bar, bar
                 ' indicators end with width 0 while the others keep 1.
                 LineType = LineType.Line
+                LineStyle = LineStyle.Solid
                 Color = Color.Black
                 Color2 = Color.Transparent
                 Width = 1
