@@ -345,12 +345,11 @@ Public Class ChartIndicatorsDialog
                 For nRow As Integer = 0 To oDatabase.RowCount - 1
 
                     Dim nChartNum As Integer = CInt(oDatabase.Table.GetValue(nRow, 0))
-                    ' A tab is added each time ChartIndex changes, so rows must be grouped by
-                    ' chart as Save writes them. The number of tabs equals the number of runs of
-                    ' ChartIndex, not the highest index plus one.
-                    If nChartNum <> nPageNumber Then
+                    ' Tabs are added up to ChartIndex, so rows must be in ascending chart order
+                    ' as Save writes them. The number of tabs equals the highest index plus one.
+                    Do While nChartNum > nPageNumber
                         nPageNumber = AddChart(0)
-                    End If
+                    Loop
 
                 Next
 
@@ -360,8 +359,8 @@ Public Class ChartIndicatorsDialog
             For nRow As Integer = 0 To oDatabase.RowCount - 1
 
                 Dim nChartNum As Integer = CInt(oDatabase.Table.GetValue(nRow, 0))
-                ' Rows whose ChartIndex has no tab are skipped. For example, stored indices 0 and
-                ' 2 give two tabs, and the rows for chart 2 are not loaded.
+                ' Rows whose ChartIndex has no tab are skipped. For example, with nCount 2, the
+                ' rows for chart 2 are not loaded.
                 If nChartNum < TabCtrl.TabCount Then
 
                     Dim oIndicator As Chart.Indicator.IndicatorType = CInt(oDatabase.Table.GetValue(nRow, 1))
@@ -504,7 +503,10 @@ Public Class ChartIndicatorsDialog
 #Region "Control Event(s)"
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        Save()
+        If Not Save() Then
+            Messenger.ShowMessage("An Error Occurred: Unable to save indicators!", Messenger.MessageType.Error, Messenger.ButtonType.OK)
+            Me.DialogResult = DialogResult.None
+        End If
     End Sub
 
     Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAdd.Click
