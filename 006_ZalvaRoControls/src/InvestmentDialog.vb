@@ -35,6 +35,11 @@ Public Class InvestmentDialog
     ''' </summary>
     Public Sub Initialize()
         Me.lblHeader.Text = "Picks For " + Date.Now.ToString("dddd, MMMM d")
+        For i As Integer = Me.Layout.Controls.Count - 1 To 0 Step -1
+            Dim oOld As InvestmentDetail = TryCast(Me.Layout.Controls(i), InvestmentDetail)
+            If (Not IsNothing(oOld)) Then RemoveHandler oOld.Analyze, AddressOf OnAnalyze
+            Me.Layout.Controls(i).Dispose()
+        Next
         Me.Layout.Controls.Clear()
 
         If (Not IsNothing(m_oData)) AndAlso (m_oData.Count > 0) Then
