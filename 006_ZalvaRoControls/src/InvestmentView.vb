@@ -32,6 +32,15 @@ Public Class InvestmentView
         ' Reset the header first so repeated calls don't prefix the type twice.
         lblHeader.Text = "Results"
 
+        For i As Integer = Layout.Controls.Count - 1 To 0 Step -1
+            Dim oOld As Control = Layout.Controls(i)
+            Dim oOldDetail As ZalvaRo.Controls.InvestmentDetail = TryCast(oOld, ZalvaRo.Controls.InvestmentDetail)
+            If Not IsNothing(oOldDetail) Then
+                RemoveHandler oOldDetail.Analyze, AddressOf OnAnalyze
+            End If
+            oOld.Dispose()
+        Next
+
         Layout.Controls.Clear()
 
         If Not IsNothing(m_oData) AndAlso m_oData.Count > 0 Then
