@@ -493,8 +493,11 @@ Public Class LookupDialog
     '===================================================================
     Private Sub List_CellMouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles List.CellMouseDoubleClick
 
-        ' Closes with OK directly, and the caller reads Symbol.
-        DialogResult = Windows.Forms.DialogResult.OK
+        ' Closes with OK directly when a data row with a symbol is current, and the caller reads
+        ' Symbol.
+        If e.RowIndex >= 0 AndAlso btnOK.Enabled Then
+            DialogResult = Windows.Forms.DialogResult.OK
+        End If
 
     End Sub
 
