@@ -636,11 +636,15 @@ Public Class OptionList
                        recRectBox.Bottom)
 
                     'Reset the cell to get rid of default text rendering
-                    e.Graphics.FillRectangle(New SolidBrush(e.CellStyle.BackColor), e.CellBounds)
+                    Using oBackBrush As New SolidBrush(e.CellStyle.BackColor)
+                        e.Graphics.FillRectangle(oBackBrush, e.CellBounds)
+                    End Using
                     ' Filling the cell wiped its grid lines, so the bottom and right borders
                     ' are redrawn.
-                    e.Graphics.DrawLine(New Pen(Me.GridColor), e.CellBounds.Left, e.CellBounds.Bottom - 1, e.CellBounds.Right - 1, e.CellBounds.Bottom - 1)
-                    e.Graphics.DrawLine(New Pen(Me.GridColor), e.CellBounds.Right - 1, e.CellBounds.Top, e.CellBounds.Right - 1, e.CellBounds.Bottom)
+                    Using oGridPen As New Pen(Me.GridColor)
+                        e.Graphics.DrawLine(oGridPen, e.CellBounds.Left, e.CellBounds.Bottom - 1, e.CellBounds.Right - 1, e.CellBounds.Bottom - 1)
+                        e.Graphics.DrawLine(oGridPen, e.CellBounds.Right - 1, e.CellBounds.Top, e.CellBounds.Right - 1, e.CellBounds.Bottom)
+                    End Using
 
                     'Draw filled rectangle for the color
                     Dim oColor As Object = oTag
@@ -705,7 +709,8 @@ Public Class OptionList
                         End If
                         oControl = cbb
                     Case ControlType.DateTimePicker
-                        dtp.Value = CDate(Me.GetCellValue(ControlType.DateTimePicker))
+                        Dim dValue As Date = CDate(Me.GetCellValue(ControlType.DateTimePicker))
+                        If dValue >= dtp.MinDate Then dtp.Value = dValue
                         oControl = dtp
                     Case ControlType.ColorPicker
                         clp.Color = CType(Me.GetCellValue(ControlType.ColorPicker), Color)
@@ -779,17 +784,25 @@ Public Class OptionList
                     Select Case oSetting.Type
                         Case SettingType.Integer
                             ' Integer and Long accept text that IsNumeric accepts as long as
-                            ' it has no "."; e.g. "12.0" is rejected.
+                            ' it has no "." and fits the type; e.g. "12.0" is rejected.
                             If Not IsNumeric(txt.Text) Or txt.Text.IndexOf(".") <> -1 Then
                                 bIsValid = False
                             Else
-                                m_gvCell.Value = CInt(txt.Text)
+                                Try
+                                    m_gvCell.Value = CInt(txt.Text)
+                                Catch ex As OverflowException
+                                    bIsValid = False
+                                End Try
                             End If
                         Case SettingType.Long
                             If Not IsNumeric(txt.Text) Or txt.Text.IndexOf(".") <> -1 Then
                                 bIsValid = False
                             Else
-                                m_gvCell.Value = CLng(txt.Text)
+                                Try
+                                    m_gvCell.Value = CLng(txt.Text)
+                                Catch ex As OverflowException
+                                    bIsValid = False
+                                End Try
                             End If
                         Case SettingType.Double
                             If Not IsNumeric(txt.Text) Then
