@@ -75,6 +75,7 @@ Public Class OptionsDialog
         oPage.Text = sName
         oPage.Controls.Add(oList)
         TabCtrl.TabPages.Add(oPage)
+        Return TabCtrl.TabPages.Count - 1
     End Function
 
     ''' <summary>
@@ -222,13 +223,15 @@ Public Class OptionsDialog
 
                 For Each oSetting As OptionList.Setting In oList.Settings
 
+                    Dim oStoredValue As Object = oSetting.Value
+
                     If oSetting.Type = OptionList.SettingType.Color Then
-                        ' Colours are stored as integers. This replaces the setting's in-memory
-                        ' value with that integer.
-                        oSetting.Value = ColorTranslatorEx.ToInt(CType(oSetting.Value, Color))
+                        ' Colours are stored as integers. The setting's in-memory value stays a
+                        ' colour.
+                        oStoredValue = ColorTranslatorEx.ToInt(CType(oSetting.Value, Color))
                     End If
 
-                    oDatabase.Table.AddRow(oSetting.Name, oSetting.Value)
+                    oDatabase.Table.AddRow(oSetting.Name, oStoredValue)
 
                 Next
 
