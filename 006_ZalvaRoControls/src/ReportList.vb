@@ -167,13 +167,13 @@ Public Class ReportList
             MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
 
             Dim ctl As ReportList.DataGridViewDateTimePickerEditingControl = CType(Me.DataGridView.EditingControl, ReportList.DataGridViewDateTimePickerEditingControl)
-            If IsDBNull(Me.Value) Then
+            If IsDBNull(Me.Value) OrElse IsNothing(Me.Value) Then
             Else
                 ctl.Value = CDate(Me.Value)
             End If
 
             Dim control As ReportList.DataGridViewDateTimePickerEditingControl = CType(Me.DataGridView.EditingControl, ReportList.DataGridViewDateTimePickerEditingControl)
-            control.Value = CDate(Me.Value)
+            If Not IsDBNull(Me.Value) AndAlso Not IsNothing(Me.Value) Then control.Value = CDate(Me.Value)
         End Sub
         Public Overrides ReadOnly Property EditType() As System.Type
             Get
@@ -378,7 +378,8 @@ Public Class ReportList
                 graphics.FillRectangle(brush, colorBoxRect)
                 graphics.DrawRectangle(Pens.Black, colorBoxRect)
 
-                Dim clrRGB As Color = CType(value, Color)
+                Dim clrRGB As Color = cellStyle.BackColor
+                If TypeOf value Is Color Then clrRGB = CType(value, Color)
 
                 Dim format As New StringFormat
                 format.Trimming = StringTrimming.Character
@@ -387,9 +388,10 @@ Public Class ReportList
 
                 graphics.DrawString(clrRGB.Name.ToString, cellStyle.Font, Brushes.Black, textBoxRect, format)
 
-                ' Only the brush made here is disposed; Pens.Black and Brushes.Black are
-                ' shared system objects.
+                ' Only the brush and format made here are disposed; Pens.Black and
+                ' Brushes.Black are shared system objects.
                 brush.Dispose()
+                format.Dispose()
             End If
         End Sub
         Public Overrides Function ParseFormattedValue(ByVal formattedValue As Object, ByVal cellStyle As System.Windows.Forms.DataGridViewCellStyle, ByVal formattedValueTypeConverter As System.ComponentModel.TypeConverter, ByVal valueTypeConverter As System.ComponentModel.TypeConverter) As Object
@@ -1618,17 +1620,28 @@ Public Class ReportList
         End If
     End Sub
     ''' <summary>
-    ''' Values go by position: table column i feeds grid column i. The grid's columns must
-    ''' follow the table's column order one to one.
+    ''' When every grid column is named after a table column, values go by name. Otherwise
+    ''' table column i feeds grid column i, and the grid's columns must follow the table's
+    ''' column order one to one.
     ''' </summary>
     Public Function AddRow(ByVal dr As DataRow) As Integer
         Dim nIndex As Integer = -1
 
         If Not IsNothing(dr) Then
             Dim oRow As New DataGridViewRow
-            For i As Integer = 0 To dr.Table.Columns.Count - 1
-                Me.AddRowValue(oRow, i, dr(i))
+            Dim bByName As Boolean = MyBase.Columns.Count > 0
+            For Each clm As DataGridViewColumn In MyBase.Columns
+                If Not dr.Table.Columns.Contains(clm.Name) Then bByName = False
             Next
+            If bByName Then
+                For Each clm As DataGridViewColumn In MyBase.Columns
+                    Me.AddRowValue(oRow, clm.Index, dr(clm.Name))
+                Next
+            Else
+                For i As Integer = 0 To dr.Table.Columns.Count - 1
+                    Me.AddRowValue(oRow, i, dr(i))
+                Next
+            End If
             nIndex = MyBase.Rows.Add(oRow)
             Me.SetAlternate(oRow)
             ' With an AutoSelection or AutoCursor mode set, each added row moves the selection
@@ -1955,7 +1968,7 @@ Public Class ReportList
                                         bFound = True
                                     End If
                                 ElseIf oType = FindType.PartialExact Then
-                                    If sValue.ToLower().IndexOf(sText.ToLower()) = sValue.Length - sText.Length Then
+                                    If sValue.ToLower().EndsWith(sText.ToLower()) Then
                                         bFound = True
                                     End If
                                 Else
@@ -1969,6 +1982,7 @@ Public Class ReportList
                             If bFound Then Exit For
                         Next
                         MyBase.Rows(i).Visible = bFound
+                        If bFound Then bResult = True
                     Next
                 End If
             End If
@@ -2028,7 +2042,7 @@ Public Class ReportList
                             ' A value that cannot be parsed, DBNull included, counts as 0 in
                             ' the range check. With no rows, nMin stays at Double.MaxValue and
                             ' nMax at Double.MinValue, so neither style is chosen.
-                            Double.TryParse(CStr(dr(dc.ColumnName)), nValue)
+                            Double.TryParse(Convert.ToString(dr(dc.ColumnName)), nValue)
                             If nValue < nMin Then nMin = nValue
                             If nValue > nMax Then nMax = nValue
                             nAvg += nValue
@@ -2416,7 +2430,7 @@ Public Class ReportList
                         Cell.Value = Item.Value
                     Else
                         If Table.Rows.Count > 0 Then
-                            MsgBox(Table.Rows(0).Item("Value"))
+                            Cell.Value = Table.Rows(0).Item("Value")
                         End If
                     End If
                     nResult = oRow.Cells.Add(Cell)
@@ -2674,19 +2688,19 @@ Public Class ReportList
                 RaiseEvent OnLinkClicked(e.ColumnIndex, e.RowIndex)
 
             ElseIf clm.GetType.IsAssignableFrom(GetType(DataGridViewButtonColumn)) Then
-                MsgBox("Button Clicked")
                 RaiseEvent OnButtonClicked(e.ColumnIndex, e.RowIndex)
 
             ElseIf clm.GetType.IsAssignableFrom(GetType(ReportList.DataGridViewParameterColumn)) Then
                 Dim ctl As ReportList.DataGridViewParameterCell = CType(MyBase.Item(e.ColumnIndex, e.RowIndex), ReportList.DataGridViewParameterCell)
                 If ctl.Enabled Then
-                    Dim ctlParameters As New ParameterDialog
-                    ' The dialog edits the cell's list. On OK the List setter runs again, so
-                    ' an emptied list disables the button.
-                    ctlParameters.List = ctl.List
-                    If ctlParameters.ShowDialog() = DialogResult.OK Then
-                        ctl.List = ctlParameters.List
-                    End If
+                    Using ctlParameters As New ParameterDialog
+                        ' The dialog edits the cell's list. On OK the List setter runs again, so
+                        ' an emptied list disables the button.
+                        ctlParameters.List = ctl.List
+                        If ctlParameters.ShowDialog() = DialogResult.OK Then
+                            ctl.List = ctlParameters.List
+                        End If
+                    End Using
                 End If
             End If
         End If
@@ -2736,7 +2750,7 @@ Public Class ReportList
                 Dim nIndex As Integer = dgrTarget.Index
                 If nIndex >= 0 And nIndex < Rows.Count Then
                     Dim dgrSource As DataGridViewRow = CType(e.Data.GetData(GetType(DataGridViewRow)), DataGridViewRow)
-                    If Not IsNothing(dgrSource) AndAlso dgrTarget.Index <> dgrSource.Index Then
+                    If Not IsNothing(dgrSource) AndAlso dgrSource.DataGridView Is Me AndAlso dgrTarget.Index <> dgrSource.Index Then
                         ' The row is removed first, then inserted at the target's old index.
                         ' With rows A B C D E, dragging B onto D gives A C D B E (after the
                         ' target). Dragging D onto B gives A D B C E (before it).
@@ -2805,11 +2819,11 @@ Public Class ReportList
                 nResult = CDbl(e.CellValue1).CompareTo(CDbl(e.CellValue2))
             Else
                 ' Falls back to culture text order when either cell is not numeric. A cell
-                ' holding Nothing cannot be compared here, because ToString is called on it.
-                nResult = String.Compare(e.CellValue1.ToString, e.CellValue2.ToString)
+                ' holding Nothing compares as empty text.
+                nResult = String.Compare(Convert.ToString(e.CellValue1), Convert.ToString(e.CellValue2))
             End If
         Else
-            nResult = String.Compare(e.CellValue1.ToString, e.CellValue2.ToString)
+            nResult = String.Compare(Convert.ToString(e.CellValue1), Convert.ToString(e.CellValue2))
         End If
         e.SortResult = nResult
         ' Handled must be True, or the grid ignores SortResult and uses its own comparison.
@@ -2818,9 +2832,9 @@ Public Class ReportList
     Private Sub ReportList_CellFormatting(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles Me.CellFormatting
         If MyBase.Columns(e.ColumnIndex).GetType.IsAssignableFrom(GetType(ReportList.DataGridViewLabelColumn)) Then
             Dim Column As ReportList.DataGridViewLabelColumn = CType(MyBase.Columns(e.ColumnIndex), ReportList.DataGridViewLabelColumn)
-            If Column.IsNumeric Then
-                ' Every cell in a numeric label column must hold a value CDbl accepts. Zero
-                ' gets neither colour.
+            If Column.IsNumeric AndAlso Not IsDBNull(e.Value) Then
+                ' A DBNull cell is left as is; every other cell in a numeric label column must
+                ' hold a value CDbl accepts. Zero gets neither colour.
                 Dim nValue As Double = CDbl(e.Value)
                 If Not IsNothing(Column.Style) Then
                     ' COLORS
