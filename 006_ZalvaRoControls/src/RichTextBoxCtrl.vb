@@ -112,7 +112,7 @@ Partial Public Class RichTextBoxCtrl
         Optional ByVal nRight As Integer = 0, Optional ByVal nBottom As Integer = 0)
 
         Dim p As Rectangle
-        p = New Rectangle(nLeft, nTop, ClientSize.Width - nRight, ClientSize.Height - nBottom)
+        p = New Rectangle(nLeft, nTop, ClientSize.Width - nLeft - nRight, ClientSize.Height - nTop - nBottom)
         ' Excludes the scrollbars from the client area.
         If m_bHasUser32 Then SendMessageRect(Handle, EM_SETRECT, 0, New RECT(p))
     End Sub
@@ -193,6 +193,7 @@ Partial Public Class RichTextBoxCtrl
 
         res = SendMessage(Handle, EM_FORMATRANGE, wParam, lpars)
         Marshal.FreeCoTaskMem(lpars)
+        SendMessage(Handle, EM_FORMATRANGE, IntPtr.Zero, IntPtr.Zero)
         e.Graphics.ReleaseHdc(hdc)
         Return res.ToInt32
     End Function
