@@ -111,7 +111,9 @@ Public Class DrawingEx
     ' ********************************************************************************
     Public Sub DrawLine(ByVal clrColor As Color, ByVal nWidth As Integer, ByVal pt As Point, ByVal pt2 As Point)
         If Not IsNothing(pt) AndAlso Not IsNothing(pt2) Then
-            m_oGraphics.DrawLine(New Pen(clrColor, nWidth), pt.X, pt.Y, pt2.X, pt2.Y)
+            Using oPen As New Pen(clrColor, nWidth)
+                m_oGraphics.DrawLine(oPen, pt.X, pt.Y, pt2.X, pt2.Y)
+            End Using
         End If
     End Sub
 
@@ -167,6 +169,7 @@ Public Class DrawingEx
             ' ignores MaxFontHeight and MaxFontSize. The body text below is capped again.
             m_bIgnoreFontCap = True
             DrawText(oTitleRect, sTitle, Nothing, clrTitleFG, clrTitleBG, DrawingEx.TextSizingType.Fitted, HorizontalAlignment.Center, VerticalAlignment.Middle)
+            m_bIgnoreFontCap = False
             oTextRect.Inflate(oTextRect.Width * -0.05, oTextRect.Height * -0.05)
             DrawText(oTextRect, sText, New Font(m_fFont.FontFamily, m_fFont.Size, FontStyle.Bold), clrTextFG, clrTextBG, DrawingEx.TextSizingType.Fitted, hAlign, vAlign)
             DrawBar(oValueRect, nValue, String.Empty, Color.Transparent, clrTextFG, clrTextBG, Color.Silver, 1)
@@ -202,11 +205,18 @@ Public Class DrawingEx
                 destinationPoints(0) = New PointF(oRect.Left, oRect.Top)
                 destinationPoints(1) = New PointF(oRect.Right, oRect.Top)
                 destinationPoints(2) = New PointF(oRect.Left, oRect.Bottom)
-                m_oGraphics.Transform = New Matrix(pathBounds, destinationPoints)
-                m_oGraphics.FillPath(New SolidBrush(clrTextFG), myPath)
-                m_oGraphics.DrawPath(New Pen(clrTextFG, 1), myPath)
+                Using oMatrix As New Matrix(pathBounds, destinationPoints)
+                    m_oGraphics.Transform = oMatrix
+                End Using
+                Using oBrush As New SolidBrush(clrTextFG)
+                    m_oGraphics.FillPath(oBrush, myPath)
+                End Using
+                Using oPen As New Pen(clrTextFG, 1)
+                    m_oGraphics.DrawPath(oPen, myPath)
+                End Using
                 ' Any transform already set on the Graphics is discarded here, not restored.
                 m_oGraphics.ResetTransform()
+                myPath.Dispose()
             ElseIf oType = DrawingEx.TextSizingType.Fitted Then
                 Dim oNewFont As Font
                 Dim nFontSize As Double
@@ -214,14 +224,21 @@ Public Class DrawingEx
                 ' not even a 1 px font fits, nothing is drawn.
                 oNewFont = New Font(oFont.FontFamily, oRect.Height, oFont.Style, GraphicsUnit.Pixel)
                 nFontSize = GetMaximumTextSize(oRect, sText, oNewFont)
+                oNewFont.Dispose()
 
                 If nFontSize > 0 Then
                     oNewFont = New Font(oFont.FontFamily, nFontSize, oFont.Style, GraphicsUnit.Pixel)
-                    m_oGraphics.DrawString(sText, oNewFont, New SolidBrush(clrTextFG), oRect, oFormat)
+                    Using oBrush As New SolidBrush(clrTextFG)
+                        m_oGraphics.DrawString(sText, oNewFont, oBrush, oRect, oFormat)
+                    End Using
+                    oNewFont.Dispose()
                 End If
             Else
-                m_oGraphics.DrawString(sText, oFont, New SolidBrush(clrTextFG), oRect, oFormat)
+                Using oBrush As New SolidBrush(clrTextFG)
+                    m_oGraphics.DrawString(sText, oFont, oBrush, oRect, oFormat)
+                End Using
             End If
+            oFormat.Dispose()
         End If
     End Sub
 
@@ -246,11 +263,15 @@ Public Class DrawingEx
         If Not IsNothing(oRect) Then
             ' Transparent means skip painting, not paint with alpha.
             If Not clrBG = Color.Transparent Then
-                m_oGraphics.FillRectangle(New SolidBrush(clrBG), oRect)
+                Using oBrush As New SolidBrush(clrBG)
+                    m_oGraphics.FillRectangle(oBrush, oRect)
+                End Using
             End If
 
             If clrBdr <> Color.Transparent And nBdrSize > 0 Then
-                m_oGraphics.DrawRectangle(New Pen(clrBdr, nBdrSize), oRect.X, oRect.Y, oRect.Width, oRect.Height)
+                Using oPen As New Pen(clrBdr, nBdrSize)
+                    m_oGraphics.DrawRectangle(oPen, oRect.X, oRect.Y, oRect.Width, oRect.Height)
+                End Using
             End If
         End If
     End Sub
@@ -355,15 +376,16 @@ Public Class DrawingEx
             nSize = Ceiling(nSize)
 
             For nIndex As Double = nSize To 1 Step -1
-                Dim oTestFont As Font = New Font(oFont.FontFamily, nIndex, oFont.Style, GraphicsUnit.Pixel)
-                Dim oTestSize As SizeF = m_oGraphics.MeasureString(sText, oTestFont)
+                Using oTestFont As Font = New Font(oFont.FontFamily, nIndex, oFont.Style, GraphicsUnit.Pixel)
+                    Dim oTestSize As SizeF = m_oGraphics.MeasureString(sText, oTestFont)
 
-                If oTestSize.Width <= oRect.Width Then
-                    If m_oGraphics.MeasureString(sText, oTestFont).Height <= oRect.Height Then
-                        nRtn = nIndex
-                        Exit For
+                    If oTestSize.Width <= oRect.Width Then
+                        If m_oGraphics.MeasureString(sText, oTestFont).Height <= oRect.Height Then
+                            nRtn = nIndex
+                            Exit For
+                        End If
                     End If
-                End If
+                End Using
             Next
         End If
 
