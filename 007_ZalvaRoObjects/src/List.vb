@@ -176,8 +176,14 @@ Public Class ParameterList
 				' The value is always stored as the raw string; ValueType is recorded but not
 				' applied.
 				oParam.Value = sValues(1)
-				' A type name that Type.GetType cannot resolve leaves ValueType as Nothing.
+				' A type name that no loaded assembly can resolve leaves ValueType as Nothing.
 				oParam.ValueType = System.Type.GetType(sValues(2))
+				If oParam.ValueType Is Nothing Then
+					For Each oAssembly As System.Reflection.Assembly In AppDomain.CurrentDomain.GetAssemblies()
+						oParam.ValueType = oAssembly.GetType(sValues(2))
+						If oParam.ValueType IsNot Nothing Then Exit For
+					Next
+				End If
 
 				m_oList.Add(oParam)
 			End If
