@@ -254,7 +254,7 @@ Public Class Program
 	Public Sub New(Optional ByVal sTitle As String = "", Optional ByVal oType As ProgramType = ProgramType.Standard, Optional ByVal oClass As Investor.[Class] = Investor.[Class].Beginner, Optional ByVal oImage As Icon = Nothing, Optional ByVal bIsLinkable As Boolean = False, Optional ByVal sPath As String = "")
 		' Every other name is derived from the title. For example, "Stock Screener Pro" gives
 		' SubTitle "Stock", Name "StockScreenerPro" and Executable "StockScreenerPro.exe". Group
-		' is taken from the space-free Name, so it equals Name.
+		' is taken from the first word of the title, so it equals SubTitle.
 		If Not String.IsNullOrEmpty(sTitle) Then
 			'Set the title
 			Title = sTitle
@@ -269,7 +269,7 @@ Public Class Program
 			Executable = Program.GetExecutable(sTitle)
 
 			'Set the group
-			Group = Program.GetGroup(Name)
+			Group = Program.GetGroup(sTitle)
 		End If
 
 		m_oType = oType  'Set the type
