@@ -1,4 +1,5 @@
 Imports System.Data
+Imports System.Globalization
 
 ''' <summary>
 ''' Holds daily bars with index 0 as the most recent and higher indexes older, which is how the
@@ -478,10 +479,10 @@ Public Class StockData
         Dim sData As String = ""
         For Each d As Data In m_lData
             sData &= FormatDate(d.Date) & ","
-            sData &= d.Open.ToString("0.00") & ","
-            sData &= d.Low.ToString("0.00") & ","
-            sData &= d.High.ToString("0.00") & ","
-            sData &= d.Close.ToString("0.00") & ","
+            sData &= d.Open.ToString("0.00", CultureInfo.InvariantCulture) & ","
+            sData &= d.Low.ToString("0.00", CultureInfo.InvariantCulture) & ","
+            sData &= d.High.ToString("0.00", CultureInfo.InvariantCulture) & ","
+            sData &= d.Close.ToString("0.00", CultureInfo.InvariantCulture) & ","
             sData &= d.Volume.ToString("0") & "|"
         Next
         Return sData
@@ -498,15 +499,15 @@ Public Class StockData
             For Each s As String In data1
                 data2 = s.Split(New Char() {ChrW(44)})
                 ' Only records with exactly six fields are read, which skips the empty record
-                ' after the trailing "|". A non-numeric field makes CDbl throw.
+                ' after the trailing "|". A non-numeric field makes the parse throw.
                 If data2.Length = 6 Then
                     d = New Data
                     ' An unparsable date becomes DateTime.MinValue.
-                    d.Date = GetDate(data2(0))
-                    d.Open = CDbl(data2(1))
-                    d.Low = CDbl(data2(2))
-                    d.High = CDbl(data2(3))
-                    d.Close = CDbl(data2(4))
+                    If Not DateTime.TryParseExact(data2(0), "MM/dd/yyyy", CultureInfo.InvariantCulture, DateTimeStyles.None, d.Date) Then d.Date = GetDate(data2(0))
+                    d.Open = Double.Parse(data2(1), CultureInfo.InvariantCulture)
+                    d.Low = Double.Parse(data2(2), CultureInfo.InvariantCulture)
+                    d.High = Double.Parse(data2(3), CultureInfo.InvariantCulture)
+                    d.Close = Double.Parse(data2(4), CultureInfo.InvariantCulture)
                     d.Volume = CDbl(data2(5))
                     myData.Add(d)
                 End If
@@ -586,9 +587,8 @@ Public Class StockData
             Dim bIsFound As Boolean = False
             Dim idx As Integer = 0
             Dim idx2 As Integer
-            ' Only the first incoming bar whose day already exists is used. Its values are
-            ' added to the stored bar and the loop stops. Incoming bars for new days are not
-            ' added.
+            ' Every incoming bar whose day already exists is used. Its values are added to
+            ' the stored bar. Incoming bars for new days are not added.
             For i As Integer = idx To myData.Count - 1
                 idx2 = GetDataIndex(myData(i))
                 If idx2 >= 0 Then
@@ -606,7 +606,6 @@ Public Class StockData
                         m_lData(idx2) = d
                         bIsFound = True
                         idx = i
-                        Exit For
                     End If
                 End If
             Next
@@ -653,9 +652,9 @@ Public Class StockData
     Public Function FormatDate(ByVal oDate As Object) As String
 
         Dim sDate As String = ""
-        ' In a custom format "/" becomes the culture's date separator. Input that is not a
-        ' date gives an empty string.
-        If IsDate(oDate) Then sDate = CDate(oDate).ToString("MM/dd/yyyy")
+        ' The invariant culture keeps "/" as the separator and the month first. Input that
+        ' is not a date gives an empty string.
+        If IsDate(oDate) Then sDate = CDate(oDate).ToString("MM/dd/yyyy", CultureInfo.InvariantCulture)
         Return sDate
 
     End Function
@@ -709,9 +708,9 @@ Public Class StockData
                 low = Double.MaxValue
                 high = Double.MinValue
                 K_ = 0
-                ' The window runs from bar i to a fixed oldest bar, so it shrinks as i grows.
-                ' With nStart 0, k 14 and d 3 the windows are bars 0-16, 1-16 and 2-16.
-                For j As Integer = i To (nStart + k + d - 1)
+                ' The window covers k bars starting at bar i.
+                ' With nStart 0, k 14 and d 3 the windows are bars 0-13, 1-14 and 2-15.
+                For j As Integer = i To (i + k - 1)
                     Dim dItem As Data = m_lData(j)
                     ' The close used is that of bar i, the newest in its window.
                     If curClos = 0 Then curClos = dItem.Close
@@ -952,8 +951,9 @@ Public Class StockData
 
         Dim nGP As Double = 0
         If m_lData.Count > 0 Then
-            ' nPeriod is capped at the number of bars.
-            If nPeriod > m_lData.Count Then nPeriod = m_lData.Count
+            ' nPeriod is capped one below the number of bars, since the averages read one bar
+            ' past the window.
+            If nPeriod >= m_lData.Count Then nPeriod = m_lData.Count - 1
             ' Always uses the newest close, whatever nStart is.
             Dim valueYesterday As Double = m_lData(0).Close
             Dim avgMove As Double = GetAverageMove(nStart, nPeriod)
