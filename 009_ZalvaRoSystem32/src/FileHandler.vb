@@ -377,10 +377,10 @@ Public Class FileHandler
         Dim sNewDir As String = sDir
         Dim cTchars As Char() = New Char(0) {}
 
-        ' Trim the Rootdir property to get rid of any "\" at the beginning of the path, then concatenate "\" character
-        ' to the end for proper formatting.
+        ' Trim the Rootdir property to get rid of any "\" at the beginning of the path (keeping a leading "\\" of a
+        ' network path), then concatenate "\" character to the end for proper formatting.
         cTchars(0) = Chr(92)
-        sNewDir = sNewDir.Trim(cTchars) & "\"
+        sNewDir = If(sNewDir.StartsWith("\\"), "\\", "") & sNewDir.Trim(cTchars) & "\"
 
         Return (sNewDir)
     End Function
