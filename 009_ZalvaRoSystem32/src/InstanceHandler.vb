@@ -17,6 +17,7 @@ Public Class InstanceHandler
 #Region " Variables "
     Private m_sTitle As String
     Private m_bIsUnique As Boolean = True
+    Private Shared m_mnInstance As Mutex
 #End Region
 
 #Region " Properties "
@@ -74,7 +75,7 @@ Public Class InstanceHandler
             ' an existing instance of the process is already started, whether
             ' the instance is in this same user's session, or in a different
             ' session.
-            Dim mnInstance As New Mutex(True, Name, bIsTrue)
+            m_mnInstance = New Mutex(True, Name, bIsTrue)
             If (bIsTrue = False) Then
                 ' Application is already running.
                 Messenger.ShowMessageEx(m_sTitle & " is already running!", _
