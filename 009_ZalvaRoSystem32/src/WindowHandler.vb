@@ -235,11 +235,11 @@ Public Class WindowHandler
 
    Public Shared Function FindWindowByClass(ByVal sClass As String, Optional ByVal bVisibleOnly As Boolean = True) As Boolean
       ' Passing Nothing as the title lets FindWindowA match any title.
-      Return (FindWindow(sClass, Nothing, bVisibleOnly) <> IntPtr.Zero)
+      Return FindWindow(sClass, Nothing, bVisibleOnly)
    End Function 'FindWindowByClass
 
    Public Shared Function FindWindowByTitle(ByVal sTitle As String, Optional ByVal bVisibleOnly As Boolean = True) As Boolean
-      Return (FindWindow(Nothing, sTitle, bVisibleOnly) <> IntPtr.Zero)
+      Return FindWindow(Nothing, sTitle, bVisibleOnly)
    End Function 'FindWindowByTitle
 
    Public Shared Function FindWindow(ByVal sClass As String, ByVal sTitle As String, Optional ByVal bVisibleOnly As Boolean = True) As Boolean
