@@ -56,4 +56,28 @@ Public Class StockDataTests
         Assert.True(Double.IsNaN(oNone.Middle) And Double.IsNaN(oNone.High) And Double.IsNaN(oNone.Low))
     End Sub
 
+    <Fact>
+    Public Sub Stochastic_TakesEachPercentKOverKBars()
+        Dim oStockData As StockData = GetSeries()
+        ' Bars 0-1 give (11 - 10) / (11 - 10) = 100 and bars 1-2 give (10 - 10) / (12 - 10) = 0.
+        Assert.Equal(50.0, oStockData.GetFastStochastic(0, 2, 2), 6)
+    End Sub
+
+    <Fact>
+    Public Sub CSV_RoundTripsUnderACommaCulture_AndMergeAddsEveryCommonDay()
+        Dim oCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dim oStockData As StockData = GetSeries()
+            Dim oBars As List(Of StockData.Data) = oStockData.FromCSV(oStockData.ToCSV)
+            Assert.Equal(5, oBars.Count)
+            Assert.Equal(New Date(2024, 1, 9), oBars(1).Date)
+            Assert.Equal(10.0, oBars(1).Close)
+            Assert.True(oStockData.MergeData(oStockData.ToCSV))
+            Assert.Equal({22.0, 20.0, 24.0, 22.0, 26.0}, oStockData.DataList.Select(Function(x) x.Close).ToArray)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = oCulture
+        End Try
+    End Sub
+
 End Class
