@@ -89,7 +89,7 @@ Partial Public Class Chart
                         oLabel.X = oRect.Left + (nLastPosX * nIndex)
                         ' True when the label sits on or beyond an edge. The point at index 0
                         ' lands exactly on Left, so it is always an axis label.
-                        oLabel.IsAxis = CBool(IIf((oLabel.X <= oRect.Left) Or (oLabel.X >= oRect.Right), True, False))
+                        oLabel.IsAxis = (oLabel.X <= oRect.Left) Or (oLabel.X >= oRect.Right)
                         oLabel.IsMonth = True
 
                         Const m_dMinWidth As Double = 7
@@ -123,7 +123,7 @@ Partial Public Class Chart
                                     ' as "5".
                                     oLabelEx.Title = CInt(dLabelDayDate.ToString("dd")).ToString
                                     oLabelEx.X = oRect.Left + (nLastPosX * nIndexCurrent)
-                                    oLabelEx.IsAxis = CBool(IIf((oLabelEx.X <= oRect.Left) Or (oLabelEx.X >= oRect.Right), True, False))
+                                    oLabelEx.IsAxis = (oLabelEx.X <= oRect.Left) Or (oLabelEx.X >= oRect.Right)
                                     oLabelEx.IsMonth = False
                                     oLabels.Add(oLabelEx)
                                     nSkip = 0

@@ -1224,7 +1224,7 @@ Public Class ReportList
         ' With Programmatic mode, a header click does not sort on its own;
         ' ReportList_ColumnHeaderMouseClick sorts through SortColumn when m_bSortable is set.
         ' IIf returns Object, hence the casts.
-        Dim oSortMode As DataGridViewColumnSortMode = CType(CInt(IIf(Me.m_bSortable, DataGridViewColumnSortMode.Programmatic, DataGridViewColumnSortMode.NotSortable)), DataGridViewColumnSortMode)
+        Dim oSortMode As DataGridViewColumnSortMode = If(Me.m_bSortable, DataGridViewColumnSortMode.Programmatic, DataGridViewColumnSortMode.NotSortable)
 
         ' SET DEFAULT AUTO-SIZE AND SET CELL VALUE TYPE
         If nWidth <= 0 Then
