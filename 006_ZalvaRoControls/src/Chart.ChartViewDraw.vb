@@ -450,7 +450,7 @@ Partial Public Class Chart
             End If
         End Sub
 
-        ' The legend stands twice; ChartArea_Paint draws it on the chart area (Chart.5.vb), so this child-control form stays out of the build.
+        ' The legend stands twice; ChartArea_Paint draws it on the chart area (Chart.SeriesDrawing.vb), so this child-control form stays out of the build.
 #If False Then
         ''' <summary>
         ''' Draws the legend into a bitmap and shows it on a child LegendView of the parent control.

@@ -519,7 +519,7 @@ Partial Public Class Chart
 
 #Region " Chart.LegendView (Class) "
 
-    ' Used only by the legend drawn on a child control (Chart.4.vb), which stays out of the build.
+    ' Used only by the legend drawn on a child control (Chart.ChartViewDraw.vb), which stays out of the build.
 #If False Then
     ''' <summary>
     ''' A control with a transparent background that shows one image over whatever lies beneath
