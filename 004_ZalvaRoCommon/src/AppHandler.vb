@@ -337,6 +337,11 @@ Public Class AppHandler
             oThread.IsBackground = True
             oThread.SetApartmentState(ApartmentState.STA)
             oThread.Start()
+
+            'WAIT UNTIL THE SPLASH THREAD OWNS THE DIALOG'S HANDLE, SO THAT THE CALLS BELOW ARE INVOKED ON THAT THREAD
+            Do While oThread.IsAlive AndAlso Not oSplashDlg.InvokeRequired
+                Thread.Sleep(10)
+            Loop
         End If
 
         'CHECK AUTHORIZATION
