@@ -56,8 +56,8 @@ namespace ZalvaRo.Net
         public void Close()
         {
             // After this the writer is unusable until Initialize is called again.
-            m_mStream.Close();
             m_xWriter.Close();
+            m_mStream.Close();
             m_mStream = null;
             m_xWriter = null;
         }
@@ -124,6 +124,7 @@ namespace ZalvaRo.Net
         public XmlNodeList Load(NameValueCollection nv = null, string sNodes = "rss/channel/item")
         {
             XmlNodeList oResult = null;
+            WebResponse oResponse = null;
             m_bIsConnected = false;
 
             try
@@ -132,7 +133,6 @@ namespace ZalvaRo.Net
                 string sPostData = "";
                 Stream sStream;
                 WebRequest oRequest;
-                WebResponse oResponse;
                 XmlDocument xmlDoc;
                 byte[] bForm;
 
@@ -179,12 +179,17 @@ namespace ZalvaRo.Net
                 // Stops external entities and DTDs from being fetched while the feed is parsed.
                 xmlDoc.XmlResolver = null;
                 xmlDoc.Load(sStream);
-                // Closing the response hands the connection back; unclosed ones block later requests.
-                oResponse.Close();
                 oResult = xmlDoc.SelectNodes(sNodes);
             }
             catch (Exception ex)
             {
+            }
+            finally
+            {
+                // Closing the response hands the connection back, also when the feed fails to
+                // parse; unclosed ones block later requests.
+                if (oResponse != null)
+                    oResponse.Close();
             }
 
             return oResult;
@@ -208,12 +213,12 @@ namespace ZalvaRo.Net
                 if (oNodes.Count > 0)
                 {
                     XmlNode oItem = oNodes[0];
-                    // Columns come only from the first item's children. An item holding an element
-                    // the first lacks makes the indexer throw, and LoadData returns false with the
-                    // rows added so far.
+                    // Columns come from the first item's children, a repeated name once; an element
+                    // that only a later item holds adds its column there.
                     foreach (XmlNode oChild in oItem.ChildNodes)
                     {
-                        m_dtData.Columns.Add(oChild.Name);
+                        if (!m_dtData.Columns.Contains(oChild.Name))
+                            m_dtData.Columns.Add(oChild.Name);
                     }
                     int nResults = 0;
                     foreach (XmlNode oNode in oNodes)
@@ -221,6 +226,8 @@ namespace ZalvaRo.Net
                         DataRow oRow = m_dtData.NewRow();
                         foreach (XmlNode oChild in oNode.ChildNodes)
                         {
+                            if (!m_dtData.Columns.Contains(oChild.Name))
+                                m_dtData.Columns.Add(oChild.Name);
                             oRow[oChild.Name] = oChild.InnerText;
                         }
                         m_dtData.Rows.Add(oRow);
