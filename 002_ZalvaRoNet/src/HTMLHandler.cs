@@ -67,6 +67,7 @@ namespace ZalvaRo.Net
         public string GetHTML(NameValueCollection nv = null)
         {
             string oData = "";
+            HttpWebResponse oResponse = null;
 
             // Cleared before each attempt so IsConnected reflects only the latest call.
             m_bIsConnected = false;
@@ -82,7 +83,8 @@ namespace ZalvaRo.Net
                 Stream sStream = null;
                 int nCount = 0;
                 WebRequest oRequest;
-                HttpWebResponse oResponse;
+                Decoder oDecoder = Encoding.UTF8.GetDecoder();
+                char[] charBuffer = new char[Encoding.UTF8.GetMaxCharCount(byteBuffer.Length)];
 
                 // build the post
                 if (!Information.IsNothing(nv) && nv.Count > 0)
@@ -126,19 +128,24 @@ namespace ZalvaRo.Net
                     nCount = sStream.Read(byteBuffer, 0, byteBuffer.Length);
                     if (nCount != 0)
                     {
-                        // Each chunk is decoded as ASCII, so any byte above 127 turns into "?" and
-                        // multi-byte characters are lost.
-                        sTemp = Encoding.ASCII.GetString(byteBuffer, 0, nCount);
+                        // The page is read as UTF-8; the decoder keeps a character that is split
+                        // between two chunks whole.
+                        sTemp = new String(charBuffer, 0, oDecoder.GetChars(byteBuffer, 0, nCount, charBuffer, 0));
                         oResult.Append(sTemp);
                     }
                 } while (nCount > 0);
-                // Closing the response hands the connection back; unclosed ones block later requests.
-                oResponse.Close();
 
                 oData = oResult.ToString();
             }
             catch (Exception ex)
             {
+            }
+            finally
+            {
+                // Closing the response hands the connection back, also when the read fails;
+                // unclosed ones block later requests.
+                if (oResponse != null)
+                    oResponse.Close();
             }
 
             return oData;
