@@ -110,8 +110,8 @@ Public Class DataHandler
   ' convert datarow to json string
   Public Shared Function DataRowToJson(ByVal oData As DataRow) As String
     If (Not IsNothing(oData)) Then
-      '  serialize the data row
-      Return JsonConvert.SerializeObject(oData)
+      '  serialize the data row's fields by column name
+      Return JsonConvert.SerializeObject(DataRowToObject(oData))
     End If
     Return Nothing
   End Function
