@@ -161,10 +161,9 @@ Public Class MartketAnalysis
             nSectionHeight = nInnerHeight * 0.039
 
 
-            ' This writes back to the field. Once Today is valid, Overall keeps that value, and
-            ' later changes to Today do not reach it. If Today is still NaN, the check runs again
-            ' on the next paint.
-            If Double.IsNaN(m_nOverall) OrElse m_nOverall <= 0 Then m_nOverall = m_nToday
+            ' Without an overall rating the box shows Today's, as it stands at this paint.
+            Dim nOverall As Double = m_nOverall
+            If Double.IsNaN(nOverall) OrElse nOverall <= 0 Then nOverall = m_nToday
 
 
             'Analysis Area
@@ -176,7 +175,7 @@ Public Class MartketAnalysis
             rc1.Height = nInnerHeight * 0.3
 
             ' Spaces become line breaks so that multi-word risk labels stack inside the box.
-            dc.DrawTextBox(rc1, "Overall Risk", Formatter.GetRisk(m_nOverall).Replace(" ", vbCrLf), Double.NaN, Green, MintCream, ColorTranslatorEx.FromRatingValue(m_nOverall, True), White, DarkSeaGreen, 1, DrawingEx.HorizontalAlignment.CENTER, DrawingEx.VerticalAlignment.MIDDLE, 15, m_nMargin)
+            dc.DrawTextBox(rc1, "Overall Risk", Formatter.GetRisk(nOverall).Replace(" ", vbCrLf), Double.NaN, Green, MintCream, ColorTranslatorEx.FromRatingValue(nOverall, True), White, DarkSeaGreen, 1, DrawingEx.HorizontalAlignment.CENTER, DrawingEx.VerticalAlignment.MIDDLE, 15, m_nMargin)
 
             'TOP RIGHT - Probability Of Correction
             Dim rc2 As New RectangleF
