@@ -123,6 +123,7 @@ Public Class DataTests
         ' Rows become dictionaries by column name; a null field stays DBNull.
         Assert.Equal("[{""Symbol"":""ACME"",""Shares"":100},{""Symbol"":""BRVO"",""Shares"":null}]", DataHandler.DataTableToJson(oTable))
         Assert.Equal(DBNull.Value, DataHandler.DataRowToObject(oTable.Rows(1))("Shares"))
+        Assert.Equal("{""Symbol"":""ACME"",""Shares"":100}", DataHandler.DataRowToJson(oTable.Rows(0)))
         Dim lRows As List(Of Dictionary(Of String, Object)) = DataHandler.DataRowsToObject(oTable.Select("Shares > 50"))
         Assert.Equal("ACME", lRows.Single()("Symbol"))
         Assert.Null(DataHandler.DataTableToObject(Nothing))

@@ -86,6 +86,48 @@ Public Class NetTests
     End Sub
 
     <Fact>
+    Public Sub XMLHandler_ReadsItemsOfUnlikeShape_ClosesAnOpenWriter_AndABadFeedFreesItsConnection()
+        Dim oWriter As New XMLHandler
+        oWriter.Initialize()
+        oWriter.BeginDocument()
+        oWriter.BeginSection("item")
+        oWriter.AddNode("title", "ACME")
+        oWriter.AddNode("category", "Stock")
+        oWriter.AddNode("category", "Tech")
+        oWriter.EndSection()
+        oWriter.BeginSection("item")
+        oWriter.AddNode("title", "BRVO")
+        oWriter.AddNode("author", "Desk")
+        oWriter.EndSection()
+        oWriter.EndDocument()
+        Dim sFeed As String = oWriter.GetXML()
+        oWriter.Close()
+        ' Closed with the document still open.
+        oWriter.Initialize()
+        oWriter.BeginDocument()
+        oWriter.Close()
+
+        ' The first two answers are no XML; two unclosed responses would hold every connection.
+        Using oServer As New LoopbackServer(Function(n) If(n < 2, "Service Unavailable", sFeed))
+            Dim oHandler As New XMLHandler With {.URL = oServer.URL}
+            Assert.Null(oHandler.Load())
+            Assert.Null(oHandler.Load())
+            Assert.True(oHandler.LoadData())
+            Assert.Equal({"title", "category", "author"}, oHandler.Data.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName).ToArray)
+            Assert.Equal("Tech", oHandler.Data.Rows(0)("category"))
+            Assert.Equal("Desk", oHandler.Data.Rows(1)("author"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HTMLHandler_ReadsThePageAsUTF8()
+        Dim sPage As String = "<html>Café " & New String("€"c, 3000) & "</html>"
+        Using oServer As New LoopbackServer(Function(n) sPage)
+            Assert.Equal(sPage, New HTMLHandler With {.URL = oServer.URL}.GetHTML())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub HTMLHandler_AddsItsFieldsToTheQuery_RetriesWhileEmpty_AndAFailureIsEmpty()
         ' The first answer is empty, the second is the page, and all after it are empty again.
         Using oServer As New LoopbackServer(Function(n) If(n = 1, "<html>ACME</html>", ""))

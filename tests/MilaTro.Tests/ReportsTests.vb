@@ -55,12 +55,20 @@ Public Class ReportsTests
         Assert.Equal(0.1, oProjection.ProjGrowth1Mo, 6)
         Assert.Equal(-0.2, oProjection.ProjGrowth1Yr, 6)
 
+        ' Without an overall rating the Overall Risk box shows Today's, also after Today changes.
         Dim oMarket As New MartketAnalysis With {.Size = New Size(300, 300), .Overall = 0, .Today = 58}
         oMarket.DrawToBitmap(New Bitmap(300, 300), New Rectangle(0, 0, 300, 300))
-        Assert.Equal(58.0, oMarket.Overall)
-        Dim oSet As New MartketAnalysis With {.Size = New Size(300, 300), .Overall = 62, .Today = 58}
-        oSet.DrawToBitmap(New Bitmap(300, 300), New Rectangle(0, 0, 300, 300))
-        Assert.Equal(62.0, oSet.Overall)
+        oMarket.Today = 20
+        Dim oSet As New MartketAnalysis With {.Size = New Size(300, 300), .Overall = 20, .Today = 58}
+        Dim oShown As New Bitmap(300, 300), oExpected As New Bitmap(300, 300)
+        oMarket.DrawToBitmap(oShown, New Rectangle(0, 0, 300, 300))
+        oSet.DrawToBitmap(oExpected, New Rectangle(0, 0, 300, 300))
+        For nX As Integer = 10 To 140 Step 5
+            For nY As Integer = 10 To 90 Step 5
+                Assert.Equal(oExpected.GetPixel(nX, nY), oShown.GetPixel(nX, nY))
+            Next
+        Next
+        Assert.Equal(0.0, oMarket.Overall)
     End Sub
 
 End Class
